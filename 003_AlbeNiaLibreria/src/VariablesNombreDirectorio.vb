@@ -1,0 +1,14 @@
+Public Class VariablesNombreDirectorio
+
+    Enum NombreDirectorio
+        ordenarPorAno
+        ordenarPorMes
+        ordenarPorDia
+        tagsParaOrdenar
+        rutaSalida
+        archivoSalida
+        configuracionActiva
+        tipoOrden
+    End Enum
+
+End Class

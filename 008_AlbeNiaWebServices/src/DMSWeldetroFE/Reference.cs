@@ -1,0 +1,688 @@
+namespace AlbeNia.WebServices.DMSWeldetroFE {
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
+    [System.SerializableAttribute()]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.Runtime.Serialization.DataContractAttribute(Name="ContactoCliente", Namespace="http://tempuri.org/")]
+    public class ContactoCliente : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
+        
+        [System.NonSerializedAttribute()]
+        private System.Runtime.Serialization.ExtensionDataObject extensionDataField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteNombresField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteApellido1Field;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteApellido2Field;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteAreaField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteCargoField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteTelefonoField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string ContClienteEmailField;
+        
+        [global::System.ComponentModel.BrowsableAttribute(false)]
+        public System.Runtime.Serialization.ExtensionDataObject ExtensionData {
+            get {
+                return this.extensionDataField;
+            }
+            set {
+                this.extensionDataField = value;
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false)]
+        public string ContClienteNombres {
+            get {
+                return this.ContClienteNombresField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteNombresField, value) != true)) {
+                    this.ContClienteNombresField = value;
+                    this.RaisePropertyChanged("ContClienteNombres");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=1)]
+        public string ContClienteApellido1 {
+            get {
+                return this.ContClienteApellido1Field;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteApellido1Field, value) != true)) {
+                    this.ContClienteApellido1Field = value;
+                    this.RaisePropertyChanged("ContClienteApellido1");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=2)]
+        public string ContClienteApellido2 {
+            get {
+                return this.ContClienteApellido2Field;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteApellido2Field, value) != true)) {
+                    this.ContClienteApellido2Field = value;
+                    this.RaisePropertyChanged("ContClienteApellido2");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=3)]
+        public string ContClienteArea {
+            get {
+                return this.ContClienteAreaField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteAreaField, value) != true)) {
+                    this.ContClienteAreaField = value;
+                    this.RaisePropertyChanged("ContClienteArea");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=4)]
+        public string ContClienteCargo {
+            get {
+                return this.ContClienteCargoField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteCargoField, value) != true)) {
+                    this.ContClienteCargoField = value;
+                    this.RaisePropertyChanged("ContClienteCargo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=5)]
+        public string ContClienteTelefono {
+            get {
+                return this.ContClienteTelefonoField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteTelefonoField, value) != true)) {
+                    this.ContClienteTelefonoField = value;
+                    this.RaisePropertyChanged("ContClienteTelefono");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=6)]
+        public string ContClienteEmail {
+            get {
+                return this.ContClienteEmailField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.ContClienteEmailField, value) != true)) {
+                    this.ContClienteEmailField = value;
+                    this.RaisePropertyChanged("ContClienteEmail");
+                }
+            }
+        }
+        
+        public event System.ComponentModel.PropertyChangedEventHandler PropertyChanged;
+        
+        protected void RaisePropertyChanged(string propertyName) {
+            System.ComponentModel.PropertyChangedEventHandler propertyChanged = this.PropertyChanged;
+            if ((propertyChanged != null)) {
+                propertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs(propertyName));
+            }
+        }
+    }
+
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
+    [System.SerializableAttribute()]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.Runtime.Serialization.DataContractAttribute(Name="Total", Namespace="http://tempuri.org/")]
+    public class Total : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
+        
+        [System.NonSerializedAttribute()]
+        private System.Runtime.Serialization.ExtensionDataObject extensionDataField;
+        
+        private decimal TotalBrutoField;
+        
+        private decimal TotalDescuentosField;
+        
+        private decimal TotalBaseField;
+        
+        private decimal TotalIvaField;
+        
+        private decimal TotalRetencionFuenteField;
+        
+        private decimal TotalRetencionIcaField;
+        
+        private decimal TotalImpoconsumoField;
+        
+        private decimal TotalRetencionIvaField;
+        
+        private decimal TotalGeneralField;
+        
+        private decimal TotalManoObraField;
+        
+        private decimal TotalRepuestosField;
+        
+        private decimal TotalTrabajosExternosField;
+        
+        private decimal TotalVentaGravadaField;
+        
+        private decimal TotalValorAnticipoField;
+        
+        private System.DateTime TotalFechaAnticipoField;
+        
+        private int TotalLineasField;
+        
+        private int TotalAdjuntosField;
+        
+        [global::System.ComponentModel.BrowsableAttribute(false)]
+        public System.Runtime.Serialization.ExtensionDataObject ExtensionData {
+            get {
+                return this.extensionDataField;
+            }
+            set {
+                this.extensionDataField = value;
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true)]
+        public decimal TotalBruto {
+            get {
+                return this.TotalBrutoField;
+            }
+            set {
+                if ((this.TotalBrutoField.Equals(value) != true)) {
+                    this.TotalBrutoField = value;
+                    this.RaisePropertyChanged("TotalBruto");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true)]
+        public decimal TotalDescuentos {
+            get {
+                return this.TotalDescuentosField;
+            }
+            set {
+                if ((this.TotalDescuentosField.Equals(value) != true)) {
+                    this.TotalDescuentosField = value;
+                    this.RaisePropertyChanged("TotalDescuentos");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=2)]
+        public decimal TotalBase {
+            get {
+                return this.TotalBaseField;
+            }
+            set {
+                if ((this.TotalBaseField.Equals(value) != true)) {
+                    this.TotalBaseField = value;
+                    this.RaisePropertyChanged("TotalBase");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=3)]
+        public decimal TotalIva {
+            get {
+                return this.TotalIvaField;
+            }
+            set {
+                if ((this.TotalIvaField.Equals(value) != true)) {
+                    this.TotalIvaField = value;
+                    this.RaisePropertyChanged("TotalIva");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=4)]
+        public decimal TotalRetencionFuente {
+            get {
+                return this.TotalRetencionFuenteField;
+            }
+            set {
+                if ((this.TotalRetencionFuenteField.Equals(value) != true)) {
+                    this.TotalRetencionFuenteField = value;
+                    this.RaisePropertyChanged("TotalRetencionFuente");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=5)]
+        public decimal TotalRetencionIca {
+            get {
+                return this.TotalRetencionIcaField;
+            }
+            set {
+                if ((this.TotalRetencionIcaField.Equals(value) != true)) {
+                    this.TotalRetencionIcaField = value;
+                    this.RaisePropertyChanged("TotalRetencionIca");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=6)]
+        public decimal TotalImpoconsumo {
+            get {
+                return this.TotalImpoconsumoField;
+            }
+            set {
+                if ((this.TotalImpoconsumoField.Equals(value) != true)) {
+                    this.TotalImpoconsumoField = value;
+                    this.RaisePropertyChanged("TotalImpoconsumo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=7)]
+        public decimal TotalRetencionIva {
+            get {
+                return this.TotalRetencionIvaField;
+            }
+            set {
+                if ((this.TotalRetencionIvaField.Equals(value) != true)) {
+                    this.TotalRetencionIvaField = value;
+                    this.RaisePropertyChanged("TotalRetencionIva");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=8)]
+        public decimal TotalGeneral {
+            get {
+                return this.TotalGeneralField;
+            }
+            set {
+                if ((this.TotalGeneralField.Equals(value) != true)) {
+                    this.TotalGeneralField = value;
+                    this.RaisePropertyChanged("TotalGeneral");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=9)]
+        public decimal TotalManoObra {
+            get {
+                return this.TotalManoObraField;
+            }
+            set {
+                if ((this.TotalManoObraField.Equals(value) != true)) {
+                    this.TotalManoObraField = value;
+                    this.RaisePropertyChanged("TotalManoObra");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=10)]
+        public decimal TotalRepuestos {
+            get {
+                return this.TotalRepuestosField;
+            }
+            set {
+                if ((this.TotalRepuestosField.Equals(value) != true)) {
+                    this.TotalRepuestosField = value;
+                    this.RaisePropertyChanged("TotalRepuestos");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=11)]
+        public decimal TotalTrabajosExternos {
+            get {
+                return this.TotalTrabajosExternosField;
+            }
+            set {
+                if ((this.TotalTrabajosExternosField.Equals(value) != true)) {
+                    this.TotalTrabajosExternosField = value;
+                    this.RaisePropertyChanged("TotalTrabajosExternos");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=12)]
+        public decimal TotalVentaGravada {
+            get {
+                return this.TotalVentaGravadaField;
+            }
+            set {
+                if ((this.TotalVentaGravadaField.Equals(value) != true)) {
+                    this.TotalVentaGravadaField = value;
+                    this.RaisePropertyChanged("TotalVentaGravada");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=13)]
+        public decimal TotalValorAnticipo {
+            get {
+                return this.TotalValorAnticipoField;
+            }
+            set {
+                if ((this.TotalValorAnticipoField.Equals(value) != true)) {
+                    this.TotalValorAnticipoField = value;
+                    this.RaisePropertyChanged("TotalValorAnticipo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=14)]
+        public System.DateTime TotalFechaAnticipo {
+            get {
+                return this.TotalFechaAnticipoField;
+            }
+            set {
+                if ((this.TotalFechaAnticipoField.Equals(value) != true)) {
+                    this.TotalFechaAnticipoField = value;
+                    this.RaisePropertyChanged("TotalFechaAnticipo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=15)]
+        public int TotalLineas {
+            get {
+                return this.TotalLineasField;
+            }
+            set {
+                if ((this.TotalLineasField.Equals(value) != true)) {
+                    this.TotalLineasField = value;
+                    this.RaisePropertyChanged("TotalLineas");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=16)]
+        public int TotalAdjuntos {
+            get {
+                return this.TotalAdjuntosField;
+            }
+            set {
+                if ((this.TotalAdjuntosField.Equals(value) != true)) {
+                    this.TotalAdjuntosField = value;
+                    this.RaisePropertyChanged("TotalAdjuntos");
+                }
+            }
+        }
+        
+        public event System.ComponentModel.PropertyChangedEventHandler PropertyChanged;
+        
+        protected void RaisePropertyChanged(string propertyName) {
+            System.ComponentModel.PropertyChangedEventHandler propertyChanged = this.PropertyChanged;
+            if ((propertyChanged != null)) {
+                propertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs(propertyName));
+            }
+        }
+    }
+
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
+    [System.SerializableAttribute()]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.Runtime.Serialization.DataContractAttribute(Name="Autorizacion", Namespace="http://tempuri.org/")]
+    public class Autorizacion : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
+        
+        [System.NonSerializedAttribute()]
+        private System.Runtime.Serialization.ExtensionDataObject extensionDataField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string NumeroAutorizacionField;
+        
+        private System.DateTime FechaInicialField;
+        
+        private System.DateTime FechaFinalField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string PrefijoField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string NumeroInicialField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string NumeroFInalField;
+        
+        [global::System.ComponentModel.BrowsableAttribute(false)]
+        public System.Runtime.Serialization.ExtensionDataObject ExtensionData {
+            get {
+                return this.extensionDataField;
+            }
+            set {
+                this.extensionDataField = value;
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false)]
+        public string NumeroAutorizacion {
+            get {
+                return this.NumeroAutorizacionField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.NumeroAutorizacionField, value) != true)) {
+                    this.NumeroAutorizacionField = value;
+                    this.RaisePropertyChanged("NumeroAutorizacion");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=1)]
+        public System.DateTime FechaInicial {
+            get {
+                return this.FechaInicialField;
+            }
+            set {
+                if ((this.FechaInicialField.Equals(value) != true)) {
+                    this.FechaInicialField = value;
+                    this.RaisePropertyChanged("FechaInicial");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=2)]
+        public System.DateTime FechaFinal {
+            get {
+                return this.FechaFinalField;
+            }
+            set {
+                if ((this.FechaFinalField.Equals(value) != true)) {
+                    this.FechaFinalField = value;
+                    this.RaisePropertyChanged("FechaFinal");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=3)]
+        public string Prefijo {
+            get {
+                return this.PrefijoField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.PrefijoField, value) != true)) {
+                    this.PrefijoField = value;
+                    this.RaisePropertyChanged("Prefijo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=4)]
+        public string NumeroInicial {
+            get {
+                return this.NumeroInicialField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.NumeroInicialField, value) != true)) {
+                    this.NumeroInicialField = value;
+                    this.RaisePropertyChanged("NumeroInicial");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=5)]
+        public string NumeroFInal {
+            get {
+                return this.NumeroFInalField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.NumeroFInalField, value) != true)) {
+                    this.NumeroFInalField = value;
+                    this.RaisePropertyChanged("NumeroFInal");
+                }
+            }
+        }
+        
+        public event System.ComponentModel.PropertyChangedEventHandler PropertyChanged;
+        
+        protected void RaisePropertyChanged(string propertyName) {
+            System.ComponentModel.PropertyChangedEventHandler propertyChanged = this.PropertyChanged;
+            if ((propertyChanged != null)) {
+                propertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs(propertyName));
+            }
+        }
+    }
+
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
+    [System.SerializableAttribute()]
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.Runtime.Serialization.DataContractAttribute(Name="Doc_Modifica", Namespace="http://tempuri.org/")]
+    public class Doc_Modifica : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
+        
+        [System.NonSerializedAttribute()]
+        private System.Runtime.Serialization.ExtensionDataObject extensionDataField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string Doc_Modifica_PrefijoField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string Doc_Modifica_NumeroAutorizacionField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string Doc_Modifica_TipoField;
+        
+        private int Doc_Modifica_NumeroField;
+        
+        private System.DateTime Doc_Modifica_FechaField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string Doc_Modifica_ConceptoField;
+        
+        [System.Runtime.Serialization.OptionalFieldAttribute()]
+        private string Doc_Modifica_CufeField;
+        
+        [global::System.ComponentModel.BrowsableAttribute(false)]
+        public System.Runtime.Serialization.ExtensionDataObject ExtensionData {
+            get {
+                return this.extensionDataField;
+            }
+            set {
+                this.extensionDataField = value;
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false)]
+        public string Doc_Modifica_Prefijo {
+            get {
+                return this.Doc_Modifica_PrefijoField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.Doc_Modifica_PrefijoField, value) != true)) {
+                    this.Doc_Modifica_PrefijoField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_Prefijo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=1)]
+        public string Doc_Modifica_NumeroAutorizacion {
+            get {
+                return this.Doc_Modifica_NumeroAutorizacionField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.Doc_Modifica_NumeroAutorizacionField, value) != true)) {
+                    this.Doc_Modifica_NumeroAutorizacionField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_NumeroAutorizacion");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=2)]
+        public string Doc_Modifica_Tipo {
+            get {
+                return this.Doc_Modifica_TipoField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.Doc_Modifica_TipoField, value) != true)) {
+                    this.Doc_Modifica_TipoField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_Tipo");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=3)]
+        public int Doc_Modifica_Numero {
+            get {
+                return this.Doc_Modifica_NumeroField;
+            }
+            set {
+                if ((this.Doc_Modifica_NumeroField.Equals(value) != true)) {
+                    this.Doc_Modifica_NumeroField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_Numero");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=4)]
+        public System.DateTime Doc_Modifica_Fecha {
+            get {
+                return this.Doc_Modifica_FechaField;
+            }
+            set {
+                if ((this.Doc_Modifica_FechaField.Equals(value) != true)) {
+                    this.Doc_Modifica_FechaField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_Fecha");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=5)]
+        public string Doc_Modifica_Concepto {
+            get {
+                return this.Doc_Modifica_ConceptoField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.Doc_Modifica_ConceptoField, value) != true)) {
+                    this.Doc_Modifica_ConceptoField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_Concepto");
+                }
+            }
+        }
+        
+        [System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue=false, Order=6)]
+        public string Doc_Modifica_Cufe {
+            get {
+                return this.Doc_Modifica_CufeField;
+            }
+            set {
+                if ((object.ReferenceEquals(this.Doc_Modifica_CufeField, value) != true)) {
+                    this.Doc_Modifica_CufeField = value;
+                    this.RaisePropertyChanged("Doc_Modifica_Cufe");
+                }
+            }
+        }
+        
+        public event System.ComponentModel.PropertyChangedEventHandler PropertyChanged;
+        
+        protected void RaisePropertyChanged(string propertyName) {
+            System.ComponentModel.PropertyChangedEventHandler propertyChanged = this.PropertyChanged;
+            if ((propertyChanged != null)) {
+                propertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs(propertyName));
+            }
+        }
+    }
+}
