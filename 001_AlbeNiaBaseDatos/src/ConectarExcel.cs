@@ -61,12 +61,12 @@ namespace AlbeNia.BaseDatos {
                 }
             }
 
-            return registroExcel;
+            return new ArrayList(registroExcel);
         }
 
-        public List<string> CargarDatosExcelHojaPredeter(string hoja) {
+        public List<string> CargarDatosExcelHojaPredeter(string hoja, string libroExcel) {
 
-            string StrConn = "provider=Microsoft.ACE.OLEDB.12.0;Data Source='\" & LibroExcel & \"';";
+            string StrConn = "provider=Microsoft.ACE.OLEDB.12.0;Data Source='" + libroExcel + "';";
             StrConn += "Extended Properties='Excel 12.0;HDR=YES;IMEX=1'";
             List<string> registroExcel = new List<string>();
 

@@ -15,7 +15,7 @@ namespace AlbeNia.BaseDatos {
     /// connection string, and returns a DataSet whose only table, if any, is "EjecucionSelect".
     /// </summary>
     public class EjecutarSelectSql {
-        public DataSet SeleccionarSelect(string sentenciaSQL, String conexionProcesos) {
+        public DataSet SeleccionarSelect(string sentenciaSQL, String conexionProcesos = "") {
 
             // A statement of the form "prefix|connection|&query" carries its own connection, which
             // replaces the one passed in. The text after a second "|&" is dropped.

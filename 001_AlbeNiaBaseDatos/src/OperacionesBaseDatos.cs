@@ -59,7 +59,7 @@ namespace AlbeNia.BaseDatos
             {
                 using (MySqlConnection conn = new MySqlConnection(conexionString))
                 {
-                    return conn.Query<T>(selectQuery, new { ID = parametro1 }).ToList();
+                    return conn.Query<T>(selectQuery, new { parametro1 }).ToList();
                 }
             }
             catch (Exception ex)
@@ -121,13 +121,17 @@ namespace AlbeNia.BaseDatos
             }
         }
 
-        public T SelectUnico<T>(string selectQuery, string parametro1 = null, string parametro2 = null, string parametro3 = null)
+        public T SelectUnico<T>(string consultaSql, params object[] parametros)
         {
             try
             {
                 using (MySqlConnection conn = new MySqlConnection(conexionString))
                 {
-                    return conn.QueryFirstOrDefault<T>(selectQuery, new { ID = parametro1, IDProyecto = parametro2, Estado = parametro3 });
+                    // The values bind in order as @parametro1, @parametro2, ...
+                    var valores = new DynamicParameters();
+                    for (int i = 0; i < (parametros?.Length ?? 0); i++)
+                        valores.Add("parametro" + (i + 1), parametros[i]);
+                    return conn.QueryFirstOrDefault<T>(consultaSql, valores);
                 }
             }
             catch (Exception ex)
@@ -204,7 +208,7 @@ namespace AlbeNia.BaseDatos
             {
                 using (MySqlConnection conn = new MySqlConnection(conexionString))
                 {
-                    return conn.Execute(updateQuery, new { Estado = parametro1, ID = parametro2, Clave = parametro3, NuevaClave = parametro4 });
+                    return conn.Execute(updateQuery, new { parametro1, parametro2, parametro3, parametro4 });
                 }
             }
             catch (Exception ex)
@@ -234,9 +238,7 @@ namespace AlbeNia.BaseDatos
             {
                 using (MySqlConnection conn = new MySqlConnection(conexionString))
                 {
-                    // This matches Update, except that the fourth value binds @NuevoEstado instead
-                    // of @NuevaClave.
-                    return conn.Execute(updateQuery, new { Estado = parametro1, ID = parametro2, Clave = parametro3, NuevoEstado = parametro4});
+                    return conn.Execute(updateQuery, new { parametro1, parametro2, parametro3, parametro4 });
                 }
             }
             catch (Exception ex)

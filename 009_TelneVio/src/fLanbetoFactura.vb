@@ -118,7 +118,7 @@ Public Class fLanbetoFactura
         Try
             ' Passes the month text chosen in cbxMes; on failure the error is shown and an empty
             ' list is returned.
-            datosExcel = ConectarAExcel.CargarDatosExcelHojaPredeter(Me.cbxMes.SelectedItem)
+            datosExcel = ConectarAExcel.CargarDatosExcelHojaPredeter(Me.cbxMes.SelectedItem, Me.txtRutaArchivo.Text)
         Catch ex As Exception
             fPrincipal.MostrarMensajes(ex.Message, "Error")
 
