@@ -20,7 +20,7 @@ Public Class AgregarTags
                 archivoFinalTemp = EjecutarETLLocal.ModificarCamposENR(archivoLeido, datosAModificarFechas) ' Linea necesaria
             End If
             Dim crearValidarCodigosBarras As New ValidarCodigosDeBarras
-            archivoFinalTemp = crearValidarCodigosBarras.ValidarCodigos(archivoLeido, Split(RutaPrincipal.DatosConfiguracion(331), vbCrLf)(0), datosAModificarCodigoBarras)
+            archivoFinalTemp = crearValidarCodigosBarras.validarCodigosBarras(archivoLeido, Split(RutaPrincipal.DatosConfiguracion(331), vbCrLf)(0), datosAModificarCodigoBarras)
             archivoFinalTemp = AgregarTagDesdeArchivo(archivoLeido)
             ' Each step below rewrites the marker as its own block followed by the marker, so the
             ' blocks land in call order just above it.
@@ -50,7 +50,7 @@ Public Class AgregarTags
             Dim primerMensajeEnLista As New ArrayList
             If archivoLeidoConfiguracion(0) = "Mensajes" Then
                 Dim InsertarMensajesLocal As New InsertarMensajes
-                primerMensajeEnLista = InsertarMensajesLocal.InsertarMensajes
+                primerMensajeEnLista = InsertarMensajesLocal.ConsolidarMensajes
                 seInsertaraMensajeInicial = True
             End If
             ' An offset of 1 skips the "Mensajes" header line so it is never copied into the

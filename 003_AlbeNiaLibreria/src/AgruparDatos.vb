@@ -14,7 +14,7 @@ Public Class AgruparDatos
         Catch ex As Exception
             ' The error is logged and not rethrown, so the caller gets the list as it stood before
             ' the grouping failed.
-            Eventos.Eventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
         Return datosAgrupadosTemp

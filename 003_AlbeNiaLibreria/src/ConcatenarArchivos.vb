@@ -131,7 +131,7 @@ Public Class ConcatenarArchivos
             End If
 
         Catch ex As Exception
-            Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
+            Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
                                                   ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
@@ -157,7 +157,7 @@ Public Class ConcatenarArchivos
                     End If
                 Next
             Catch ex As Exception
-                Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
+                Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
                                                       ex.Message, ex.StackTrace, "", "", "", "", "", "")
             End Try
         Next
@@ -175,7 +175,7 @@ Public Class ConcatenarArchivos
                 MoverYEliminarArchivos.EliminarArchivo(programaDeControl + k.ToString() & BuscarUsuarioEjecucion.GetProcessid)
             Next
         Catch ex As Exception
-            Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
+            Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
                                                   ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
@@ -230,7 +230,7 @@ Public Class ConcatenarArchivos
                 End If
             Catch ex As Exception
                 InfArchivoConcatenados(Lineas) = Path.GetFileName(nombreArchivoMigrar) + "&" & DatosParaProcesamientoHilo(Lineas) & "& &" & ex.Message & "&" & ex.StackTrace
-                Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
+                Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
                                                       ex.Message, ex.StackTrace, "", "", "", "", "", "")
             End Try
         Next
@@ -294,7 +294,7 @@ Public Class ConcatenarArchivos
 
 
         Catch ex As Exception
-            Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
+            Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
                                                   ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
@@ -324,7 +324,7 @@ Public Class ConcatenarArchivos
                 Else
                     programaDeControl = RutaPrincipal.DatosConfiguracion(32)
                 End If
-                Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
             End Try
         Else
             LeerControl = False
@@ -353,7 +353,7 @@ Public Class ConcatenarArchivos
                     Next
                 Next
             Catch ex As Exception
-                Call Eventos.ProcesarEventosAsincrono(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
+                Call Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", DatosEventos.SerieEmpresa, "",
                                                       ex.Message, ex.StackTrace, "", "", "", "", "", "")
             End Try
         End If

@@ -51,7 +51,7 @@ Public Class ConsultarCorreoEnArchivos
             Next
         Catch ex As Exception
             ' The error is logged and the terms matched so far are still returned.
-            Eventos.abrirProcesodeSeguimiento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message(), ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message(), ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return Retorno
     End Function
@@ -65,7 +65,7 @@ Public Class ConsultarCorreoEnArchivos
                 Retorno = ConsultarArchivoExcel.CargarDatosExcel(archivoExcel, "")
             End If
         Catch ex As Exception
-            Eventos.abrirProcesodeSeguimiento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message(), ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message(), ex.StackTrace, "", "", "", "", "", "")
 
         End Try
         Return Retorno

@@ -130,7 +130,7 @@ Public Class ConsultarProcesoNRA
             Next
         Catch ex As Exception
             ' The error is logged and the names read so far are returned.
-            Eventos.abrirProcesodeSeguimiento(RutaPrincipal.EventoError, "", "_ _ _ _", "", ex.Message(), ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _", "", ex.Message(), ex.StackTrace, "", "", "", "", "", "")
         End Try
 
         Return procesosEncontrados

@@ -209,7 +209,7 @@ Public Class CrearArchivoExcelCertificadoSelviria
                         rowIndex = rowIndex + 1
 
                     Catch ex As Exception
-                        Eventos.ab("Error", ex.Message, ex.StackTrace, "", "", "", "", "", "", "", "", "")
+                        Eventos.ProcesarEventos("Error", ex.Message, ex.StackTrace, "", "", "", "", "", "", "", "", "")
                     End Try
                 Next
             Next
@@ -253,7 +253,7 @@ Public Class CrearArchivoExcelCertificadoSelviria
 
         Catch e As Exception
 
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", e.Message, e.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", e.Message, e.StackTrace, "", "", "", "", "", "")
 
         End Try
     End Sub

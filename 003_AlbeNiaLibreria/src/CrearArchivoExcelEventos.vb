@@ -30,7 +30,7 @@ Public Class CrearArchivoExcelEventos
 
             ' Failures, including a setting too short to index, are logged and not rethrown.
             Dim cEventos As New ProcesarEventos
-            cEventos.ab(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            cEventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
         End Try
 

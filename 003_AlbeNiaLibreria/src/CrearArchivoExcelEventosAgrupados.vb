@@ -76,7 +76,7 @@ Public Class CrearArchivoExcelEventosAgrupados
 
         Catch ex As Exception
 
-            Eventos.ab(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
         End Try
 
@@ -267,7 +267,7 @@ Public Class CrearArchivoExcelEventosAgrupados
         Catch ex As Exception
 
             ' Logged and not rethrown, so the caller moves on to the next cycle.
-            Eventos.ab(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
         End Try
 

@@ -40,7 +40,7 @@ Public Class CrearArchivoExcelEventosSencillos
             conjuntoDatosResultado = EjecutarSelect.SeleccionarSelect(selectSQL, DatosConfiguracion(226))
             GenearArchivoExcel(conjuntoDatosResultado, datosConSQL(1), datosConSQL)
         Catch ex As Exception
-            Eventos.ab(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -90,7 +90,7 @@ Public Class CrearArchivoExcelEventosSencillos
             operacionesComunes.WriteToFile(nombreArchivoSalida, hssfworkbook)
 
         Catch ex As Exception
-            Eventos.ab(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -251,7 +251,7 @@ Public Class CrearArchivoExcelEventosSencillos
             sheet1.AutoSizeColumn(11)
 
         Catch ex As Exception
-            Eventos.ab(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 End Class

@@ -46,7 +46,7 @@ Public Class CrearArchivoExcelRalmeVio
             ' GenearArchivoExcel catches its own errors from the sheets onward, so this only sees
             ' failures while creating the workbook and setting its properties. Mensaje then stays
             ' "".
-            Eventos.InsertarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
         End Try
 
@@ -127,7 +127,7 @@ Public Class CrearArchivoExcelRalmeVio
 
             ' Sheet builders catch their own exceptions, so this mainly receives directory, delete
             ' and write errors. The message replaces the path as the return value.
-            Eventos.InsertarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
             Mensaje = ex.Message
         End Try
@@ -584,7 +584,7 @@ Public Class CrearArchivoExcelRalmeVio
 
         Catch ex As Exception
 
-            Eventos.InsertarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
             Mensaje = ex.Message
 
@@ -1248,7 +1248,7 @@ Public Class CrearArchivoExcelRalmeVio
 
         Catch ex As Exception
 
-            Eventos.InsertarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
 
             Mensaje = ex.Message
 

@@ -152,7 +152,7 @@ Public Class DefinirNombresDirectorios
                 CrearDirectorios.CrearDirectorio(DirectorioCompleto)
                 DefinirNombre = Path.Combine(DirectorioCompleto, NombreArchivoEnOCR)
             Catch ex As Exception
-                Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
                 DirectorioCompleto = DirectorioEnProcesados & DirectorioDeTrabajo
                 DefinirNombre = Path.Combine(DirectorioCompleto, NombreArchivoEnOCR)
                 CrearDirectorios.CrearDirectorio(DirectorioCompleto)
@@ -180,7 +180,7 @@ Public Class DefinirNombresDirectorios
                 odenarDirectorios.Add(indiceActualParaOrdenDirectorios)
 
             Catch ex As Exception
-                Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
                 odenarDirectorios.Add("")
             End Try
             odenarDirectorios.Add(RutaPrincipal.DatosConfiguracion(34))
@@ -199,7 +199,7 @@ Public Class DefinirNombresDirectorios
                 respuesta = respuesta.Replace(".pdf", espacio)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", IndiceProcesado & "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", IndiceProcesado & "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return respuesta
     End Function

@@ -30,7 +30,7 @@ Public Class DescargarDesdeFTP
                 End If
             Next
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -64,7 +64,7 @@ Public Class DescargarDesdeFTP
                 resultado = ftp.SendCommand(timeout, "SITE DIRSTYLE")
                 archivosftp = ftp.GetDirectoryList(timeout, carpetaorigen)
             Catch ex As Exception
-                Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
                 resultado = ftp.Connect(timeout, servidor, puerto)
                 ftp.Login(timeout, usuario, password)
                 resultado = ftp.SendCommand(timeout, "SITE DIRSTYLE")
@@ -101,11 +101,11 @@ Public Class DescargarDesdeFTP
                         Eventos.ProcesarEventosMultiples(rutadestino, RutaPrincipal.EventoFTP, otrosDatosFormatoDetalle, ValoresBaseDeDatos)
                     End If
                 Catch ex As Exception
-                    Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                    Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
                 End Try
             Next
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
     End Sub
@@ -121,11 +121,11 @@ Public Class DescargarDesdeFTP
             Case "Renombrar"
                 ftp.RenameFile(timeout, Path.Combine(archivoRemoto, archivoFTP), Path.Combine(archivoRemoto, "Procesado_" & archivoFTP))
             Case Else
-                    Eventos.ab("ArchivosDescargados", archivoFTP, "", "", "", "", "", "", "", "", "", "")
+                    Eventos.ProcesarEventos("ArchivosDescargados", archivoFTP, "", "", "", "", "", "", "", "", "", "")
             End Select
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
     ''' <summary>
@@ -163,12 +163,12 @@ Public Class DescargarDesdeFTP
                         ' which is logged for that file alone.
                         session.GetFiles(carpetaorigen, rutadestino, False).Check()
                     Catch ex As Exception
-                        Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                        Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
                     End Try
                 Next
             End Using
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
 

@@ -250,7 +250,7 @@ Public Class EnviarCorreosSmtp
             ' Failures before or outside the send (parameter positions, recipients, logo
             ' files, credentials) skip the send log. They go to the event log and
             ' _LogErrorCorreo.txt instead.
-            Eventos.RegistrarEvento(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace,     '#exceptionPilaTexto
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace,     '#exceptionPilaTexto
                        "", "", "", "", "", "")
 
             Dim listRegistroconsolidado As New ArrayList

@@ -103,7 +103,7 @@ Public Class EstabilizadorOperacionesComunes
                 End If
             Next
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
                              ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return objProcesado
@@ -179,7 +179,7 @@ Public Class EstabilizadorOperacionesComunes
                 End If
             Next
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
                           ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         ' The last group is always added, even when empty; an unclosed trailing block is left out.
@@ -245,7 +245,7 @@ Public Class EstabilizadorOperacionesComunes
                 Next
             End If
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
                                   ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
@@ -283,7 +283,7 @@ Public Class EstabilizadorOperacionesComunes
                 GuardarDatosLeidos()
             Next
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
                          ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         datosLeidos.Add(datosLeidosH)
@@ -293,7 +293,7 @@ Public Class EstabilizadorOperacionesComunes
 
     Public Function InsertarMensajes() As ArrayList
         Dim objInsertarMensajes As New InsertarMensajes
-        Dim Enviado As ArrayList = objInsertarMensajes.InsertarMensajeBD
+        Dim Enviado As ArrayList = objInsertarMensajes.ConsolidarMensajes
         Return Enviado
     End Function
 
@@ -303,7 +303,7 @@ Public Class EstabilizadorOperacionesComunes
             ' No separator is inserted, so rutaArchivoEstable must end with one.
             EscribirArchivosConsolidados.EscribirArchivoNombreFijoYCodificacion(rutaArchivoEstable & System.IO.Path.GetFileName(nombreArchivoAProcesar), datosEstructuraAlbeNia)
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
                                  ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
@@ -330,7 +330,7 @@ Public Class EstabilizadorOperacionesComunes
                 End If
             Next
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "",
                                   ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return Email

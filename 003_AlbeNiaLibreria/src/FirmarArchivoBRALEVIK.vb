@@ -47,7 +47,7 @@ Public Class FirmarArchivoBRALEVIK
         Catch ex As Exception
             teError = "Error: " & ex.Message
             feRutaArchivoConFirma = feRutaArchivoSinFirma.Replace("_ConFirma", "_SinFirma")
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, feRutaArchivoSinFirma, "_ _ _ _", "",
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, feRutaArchivoSinFirma, "_ _ _ _", "",
                                      ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return feRutaArchivoConFirma

@@ -110,7 +110,7 @@ Public Class InsertarMetaData
 
             MoverYEliminarArchivos.MoverArchivo(NombreArchivo2, archivoPDF)
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 

@@ -65,7 +65,7 @@ My.Computer.FileSystem.GetFiles(System.IO.Path.GetDirectoryName(NombreArchivoPDF
                 ' If the rename fails, the merged file keeps its _C name.
                 MoverYEliminarArchivos.MoverArchivo(NombreArchivoPDF, nuevoNombreArchivoPDF)
             Catch ex As Exception
-                Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
             End Try
         End If
     End Sub
@@ -97,7 +97,7 @@ My.Computer.FileSystem.GetFiles(System.IO.Path.GetDirectoryName(NombreArchivoPDF
                 CopiarArchivosA(nombreArchFinal)
             End If
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
     End Sub
@@ -176,7 +176,7 @@ My.Computer.FileSystem.GetFiles(System.IO.Path.GetDirectoryName(NombreArchivoPDF
                             n = reader.NumberOfPages()
                         End If
                     Catch ex As Exception
-                        Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                        Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
                     End Try
                 End While
                 ' Close writes the trailer and closes the output stream, and the file is
@@ -185,7 +185,7 @@ My.Computer.FileSystem.GetFiles(System.IO.Path.GetDirectoryName(NombreArchivoPDF
                 resultado = True
             End If
         Catch ex As Exception
-            Eventos.ProcesarEvento(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return resultado
     End Function

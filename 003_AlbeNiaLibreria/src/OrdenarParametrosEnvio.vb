@@ -61,10 +61,10 @@ Public Class OrdenarParametrosEnvio
         End If
 
         Dim construirAsunto As New ConstruirAsunto 'tmpAsunto
-        Dim asuntoEmail As String = construirAsunto.ObtenerAsunto(configuracionCorreo(10), QuitarCaracteres.QuitarCaracteresDesdeArchivo(RutaPrincipal.RutaConfigOQuitarCaracteres, DatosSplit(1)))
+        Dim asuntoEmail As String = construirAsunto.ConstruirAsunto(configuracionCorreo(10), QuitarCaracteres.QuitarCaracteresDesdeArchivo(RutaPrincipal.RutaConfigOQuitarCaracteres, DatosSplit(1)))
 
         Dim construirMensaje As New ConstruirCuerpoMensaje
-        Dim aCuerpoEmail As String = construirMensaje.ObtenerCuerpoMensaje(configuracionCorreo(12), QuitarCaracteres.QuitarCaracteresDesdeArchivo(RutaPrincipal.RutaConfigOQuitarCaracteres, DatosSplit(2)))
+        Dim aCuerpoEmail As String = construirMensaje.ConstruirBodyEmail(configuracionCorreo(12), QuitarCaracteres.QuitarCaracteresDesdeArchivo(RutaPrincipal.RutaConfigOQuitarCaracteres, DatosSplit(2)))
         ' @fecha becomes today's short date in the current culture.
         aCuerpoEmail = aCuerpoEmail.Replace("@fecha", DateTime.Now.ToShortDateString)
 

@@ -213,7 +213,7 @@ Public Class PartirDatos
         Catch ex As Exception
             ' The exception is caught so the thread never ends by throwing. The group keeps
             ' whatever it held when the error occurred.
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -225,7 +225,7 @@ Public Class PartirDatos
                 DatosImpresion = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, listadoTags, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -237,7 +237,7 @@ Public Class PartirDatos
                 DatosOrdenDirectorio = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, datosTagsOrdenDirectorio, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -249,7 +249,7 @@ Public Class PartirDatos
                 DatosProgramaControl = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, listadoTags, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -261,7 +261,7 @@ Public Class PartirDatos
                 DatosUsuariosImpresion = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, listadoTags, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -273,7 +273,7 @@ Public Class PartirDatos
                 DatosContrasenaPDF = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, listadoTags, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -366,7 +366,7 @@ Public Class PartirDatos
             End If
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -379,7 +379,7 @@ Public Class PartirDatos
                 DatosProcesamiento = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, listadoTags, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -391,7 +391,7 @@ Public Class PartirDatos
                 DatosIntegrarArchivosPDF = OperacionesComunesPartirDatos.BuscarTags(ArchivoLeido, listadoTags, True)
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -411,7 +411,7 @@ Public Class PartirDatos
                 End If
             End If
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -433,7 +433,7 @@ Public Class PartirDatos
             DatosEmail = ProcesarParticionDatosTagsEmail.PartirArchivoDatos(DatosTagsEmail, ArchivoLeido)
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -450,7 +450,7 @@ Public Class PartirDatos
                 ' row is the tag. Rows whose third field is blank are dropped, so
                 ' "a|b|@FAV02&c|d|" keeps only "@FAV02". A row with fewer than three fields
                 ' throws, and the exception is caught below.
-                Dim programacionDatosfev As String() = RutaPrincipal.DatosConfiguracion(327).ToString.Split("&", StringSplitOptions.RemoveEmptyEntries)
+                Dim programacionDatosfev As String() = RutaPrincipal.DatosConfiguracion(327).ToString.Split({"&"}, StringSplitOptions.RemoveEmptyEntries)
                 Dim ListaDatosProgramacionPDCFEV As String() = programacionDatosfev.Where(Function(linea) Not String.IsNullOrWhiteSpace(linea.Split("|")(2))).ToArray
 
                 Dim listaTagListaImpuestos As New Text.StringBuilder
@@ -529,7 +529,7 @@ Public Class PartirDatos
             Next
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
     Private Function AgruparImpuestos(ByVal DatosFacturaElectronicaV2 As ArrayList)
@@ -571,7 +571,7 @@ Public Class PartirDatos
             Next
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
         Return resultado
@@ -588,7 +588,7 @@ Public Class PartirDatos
             End If
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -604,7 +604,7 @@ Public Class PartirDatos
 
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -636,7 +636,7 @@ Public Class PartirDatos
             End If
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
     End Sub
 
@@ -660,7 +660,7 @@ Public Class PartirDatos
             resultado = texto.ToString
 
         Catch ex As Exception
-            Eventos.ab(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return resultado
     End Function

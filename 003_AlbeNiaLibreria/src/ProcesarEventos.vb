@@ -15,38 +15,38 @@ Imports Serilog.Events
 
 Public Class ProcesarEventos
 
-    Public Sub ab(tipoEvento As String, Optional archivoProcesar As String = "", Optional parametro2 As String = "", Optional parametro3 As String = "", Optional parametro4 As String = "", Optional parametro5 As String = "", Optional parametro6 As String = "", Optional parametro7 As String = "", Optional parametro8 As String = "", Optional parametro9 As String = "", Optional rutaS3 As String = "", Optional empresaIdentificador As String = "")
+    Public Sub ProcesarEventos(tipoEvento As String, Optional RutaArchivoAEnviar As String = "", Optional encabezadoNomina As String = "", Optional NITProveedor As String = "", Optional Mensaje As String = "", Optional Detalles As String = "", Optional parametro6 As String = "", Optional parametro7 As String = "", Optional parametro8 As String = "", Optional parametro9 As String = "", Optional rutaS3 As String = "", Optional empresaIdentificador As String = "")
         ' Apostrophes are removed from every field. Parameters 4 and 5 also turn "_" into "*" and
         ' CRLF into "/", so the printed line stays on one line.
-        Dim eventoArchivo = Date.Now.ToString("yyyy-MM-dd") & "|" & Date.Now.ToString("HH:mm:ss") & "|" + tipoEvento.Replace("'", "") & "|" + archivoProcesar.Replace("'", "") & "|" + parametro2.Replace("'", "") & "|" & parametro3.Replace("'", "") & "|" & parametro4.Replace("'", "").Replace("_", "*").Replace(vbCrLf, "/") & "|" & parametro5.Replace("'", "").Replace("_", "*").Replace(vbCrLf, "/") & "|" & parametro6.Replace("'", "") & "|" & parametro7.Replace("'", "") & "|" & parametro8.Replace("'", "") & "|" & parametro9.Replace("'", "") & "|" & rutaS3.Replace("'", "")
-        Dim archivoProcesado As String = parametro3 'tipoEvento
+        Dim eventoArchivo = Date.Now.ToString("yyyy-MM-dd") & "|" & Date.Now.ToString("HH:mm:ss") & "|" + tipoEvento.Replace("'", "") & "|" + RutaArchivoAEnviar.Replace("'", "") & "|" + encabezadoNomina.Replace("'", "") & "|" & NITProveedor.Replace("'", "") & "|" & Mensaje.Replace("'", "").Replace("_", "*").Replace(vbCrLf, "/") & "|" & Detalles.Replace("'", "").Replace("_", "*").Replace(vbCrLf, "/") & "|" & parametro6.Replace("'", "") & "|" & parametro7.Replace("'", "") & "|" & parametro8.Replace("'", "") & "|" & parametro9.Replace("'", "") & "|" & rutaS3.Replace("'", "")
+        Dim archivoProcesado As String = NITProveedor 'tipoEvento
         Dim RutaProcesados As String
         ' This is true whenever configuration is loaded. Index 96 must then exist, or this line
-        ' throws outside the Try. Otherwise the processed file falls back to parametro3.
+        ' throws outside the Try. Otherwise the processed file falls back to NITProveedor.
         If RutaPrincipal.DatosConfiguracion.Count - 1 >= 0 Then
-            RutaProcesados = System.IO.Path.Combine(RutaPrincipal.DatosConfiguracion(96), "Procesados", System.IO.Path.GetFileName(archivoProcesar))
+            RutaProcesados = System.IO.Path.Combine(RutaPrincipal.DatosConfiguracion(96), "Procesados", System.IO.Path.GetFileName(RutaArchivoAEnviar))
             archivoProcesado = RutaProcesados
         End If
 
-        If parametro2.Contains("_") AndAlso Not String.IsNullOrEmpty(parametro2.Split("_")(0).Trim()) Then
+        If encabezadoNomina.Contains("_") AndAlso Not String.IsNullOrEmpty(encabezadoNomina.Split("_")(0).Trim()) Then
             Try
 
                 ' The key is the text before the first "_", trimmed, with "-" removed and "&&"
                 ' decoded to "_". For example, "FE-0&&1_rest" gives "FE0_1". The split happens
-                ' before parametro2 is decoded, so an encoded underscore stays inside the number.
-                Dim numeroDocumento As String = parametro2.Split("_")(0).Trim().Replace("-", "").Replace("&&", "_")
+                ' before encabezadoNomina is decoded, so an encoded underscore stays inside the number.
+                Dim numeroDocumento As String = encabezadoNomina.Split("_")(0).Trim().Replace("-", "").Replace("&&", "_")
                 Dim fechaHora As String = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
-                parametro2 = parametro2.Replace("&&", "_")
+                encabezadoNomina = encabezadoNomina.Replace("&&", "_")
 
                 If dictGuardarEventoProcesamiento.ContainsKey(numeroDocumento) Then
 
                     Dim eventosActuales = dictGuardarEventoProcesamiento(numeroDocumento)
-                    Dim nuevoEvento = $"{fechaHora} {tipoEvento} | {archivoProcesar} | {parametro2} | {parametro4}"
+                    Dim nuevoEvento = $"{fechaHora} {tipoEvento} | {RutaArchivoAEnviar} | {encabezadoNomina} | {Mensaje}"
                     dictGuardarEventoProcesamiento(numeroDocumento) = eventosActuales & vbCrLf & nuevoEvento
 
                 Else
 
-                    Dim EventosNuevos = fechaHora & " " & "Archivo A Procesar" & " | " & archivoProcesar & vbCrLf & fechaHora & " " & "Empresa Identificador" & " | " & empresaIdentificador & vbCrLf & fechaHora & " " & "Archivo Procesado" & " | " & archivoProcesado & vbCrLf & fechaHora & " " & "Configuracion" & " | " & parametro5 & vbCrLf & fechaHora & " " & tipoEvento & " | " & parametro2 & " | " & parametro4
+                    Dim EventosNuevos = fechaHora & " " & "Archivo A Procesar" & " | " & RutaArchivoAEnviar & vbCrLf & fechaHora & " " & "Empresa Identificador" & " | " & empresaIdentificador & vbCrLf & fechaHora & " " & "Archivo Procesado" & " | " & archivoProcesado & vbCrLf & fechaHora & " " & "Configuracion" & " | " & Detalles & vbCrLf & fechaHora & " " & tipoEvento & " | " & encabezadoNomina & " | " & Mensaje
 
                     dictGuardarEventoProcesamiento.Add(numeroDocumento, EventosNuevos)
                 End If
@@ -70,8 +70,8 @@ Public Class ProcesarEventos
         If Not String.IsNullOrEmpty(numeroDocumento) Then
             Try
 
-                ' The number is used as given, without ab's normalization. "FE-001" stored here
-                ' and "FE-001_x" passed to ab end up under different keys.
+                ' The number is used as given, without ProcesarEventos's normalization. "FE-001" stored here
+                ' and "FE-001_x" passed to ProcesarEventos end up under different keys.
                 If dictGuardarEventoProcesamiento.ContainsKey(numeroDocumento) Then
 
                     Dim eventosActuales = dictGuardarEventoProcesamiento(numeroDocumento)
@@ -122,10 +122,10 @@ Public Class ProcesarEventos
             If dato <> "" Then
                 ' The padding guarantees indices 0 to 4 exist, and absent fields arrive as " ".
                 ' For example, "a.xml" splits into "a.xml", " ", " ", " ", " ", " ", "". A "&&" in
-                ' a record is split here, so it never reaches ab's "&&" decoding.
+                ' a record is split here, so it never reaches ProcesarEventos's "&&" decoding.
                 dato = dato & "& & & & & &"
                 Dim eventosMemoria = Split(dato, "&")
-                ab(tipoEvento, eventosMemoria(0), eventosMemoria(1), eventosMemoria(2), eventosMemoria(3), eventosMemoria(4))
+                ProcesarEventos(tipoEvento, eventosMemoria(0), eventosMemoria(1), eventosMemoria(2), eventosMemoria(3), eventosMemoria(4))
             End If
         Next
     End Sub
@@ -133,11 +133,11 @@ Public Class ProcesarEventos
 
         '***** Guardar Tags Leidos del XML de Documentos Comerciales
         For Each j In datosTags
-            ' The first "|" segment becomes the document key in ab. For example, "DOC1|val"
+            ' The first "|" segment becomes the document key in ProcesarEventos. For example, "DOC1|val"
             ' becomes "DOC1_val", which gives the key "DOC1".
             j = j.ToString.Replace("|", "_")
 
-            ab(tipoEvento, Path.GetFileName(nombreArchivos), j)
+            ProcesarEventos(tipoEvento, Path.GetFileName(nombreArchivos), j)
         Next
 
     End Sub

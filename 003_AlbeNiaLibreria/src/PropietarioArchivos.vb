@@ -35,7 +35,7 @@ Public Class PropietarioArchivos
         Catch ex As Exception
             ' An owner without "\" makes Substring throw. That error, and any other, is reported
             ' as an event and "" is returned.
-            Eventos.EnviarEventoError(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
         Return nuevonombreArchivo
     End Function

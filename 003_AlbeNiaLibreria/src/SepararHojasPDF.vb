@@ -52,7 +52,7 @@ Public Class SepararHojasPDF
 
             Catch ex As Exception
                 Dim gProcesar As New ProcesarEventos
-                gProcesar.EscribirEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+                gProcesar.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
             End Try
         Next
     End Sub

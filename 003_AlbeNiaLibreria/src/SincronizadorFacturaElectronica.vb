@@ -41,7 +41,7 @@ Public Class SincronizadorFacturaElectronica
 
 
         Catch ex As Exception
-            Eventos.EscribirEventos(RutaPrincipal.EventoError, nombreArchivoAProcesar, "_ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, nombreArchivoAProcesar, "_ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
         Return respuesta

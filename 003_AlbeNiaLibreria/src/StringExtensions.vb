@@ -4,6 +4,7 @@ Friend Module StringExtensions
     ''' Clamps to the end of the string. ("abcdef", 4, 5) gives "ef", and a start past the end gives
     ''' "".
     ''' </summary>
+    <Runtime.CompilerServices.Extension()>
     Public Function SafeSubstring(aString As String, startIndex As Integer, length As Integer) As String
         If startIndex + length > aString.Length Then
             If startIndex > aString.Length Then

@@ -50,7 +50,7 @@ Public Class SubirAFTP
 
 
         Catch ex As Exception
-            Eventos.EscribirEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _ _ _", "", ex.Message, ex.StackTrace, "", "", "", "", "", "")
         End Try
 
     End Sub
@@ -166,7 +166,7 @@ Public Class SubirAFTP
                     errCopiaDeArchivos = True
                 Catch ex As Exception
                     errCopiaDeArchivos = True
-                    Eventos.EscribirEventos(RutaPrincipal.EventoError, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, ex.Message, ex.StackTrace, "", "", "", "", "", "", "")
+                    Eventos.ProcesarEventos(RutaPrincipal.EventoError, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, ex.Message, ex.StackTrace, "", "", "", "", "", "", "")
                 End Try
 
 
@@ -180,9 +180,9 @@ Public Class SubirAFTP
                         ' part 3.
                         cliente.PutFile(transferTypeCode, NombreDeArchivoRNUevo.Replace(ExtSubir, ExtREsp), rutaDeArchivoLocal.Replace(".csv", multNombreArCSVUString(4)))
 
-                        Eventos.EscribirEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
+                        Eventos.ProcesarEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
                     Catch ex As Exception
-                        Eventos.EscribirEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
+                        Eventos.ProcesarEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
                     End Try
 
                     'si es la primer vez que entra 'Como es CSV sube el pdf, y toma el nombre original del pdf
@@ -203,7 +203,7 @@ Public Class SubirAFTP
 
                         'Subir archivo pdf
                         cliente.PutFile(transferTypeCode, NombreDeArchivoRNUevo, rutaDeArchivoLocal.Replace("csv", "pdf"))
-                        Eventos.EscribirEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
+                        Eventos.ProcesarEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
                     End If
 
                     ftpR = ""
@@ -237,7 +237,7 @@ Public Class SubirAFTP
 
                         rutaDeArchivoLocal = ArchivosAEliminar(z)
                         cliente.PutFile(transferTypeCode, nombreArchivo, rutaDeArchivoLocal)
-                        Eventos.EscribirEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
+                        Eventos.ProcesarEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, "", "", "", "", "", "", "", "", "")
                         MoverYEliminarArchivos.EliminarArchivo(nombreArchivo)
                     Catch ex As Exception
                         Console.WriteLine(ex.Message)
@@ -253,7 +253,7 @@ Public Class SubirAFTP
             ' Disconnect also runs on failure so the session is not left open. An exception from
             ' Disconnect itself leaves this Sub.
             cliente.Disconnect(transferTypeCode)
-            Eventos.EscribirEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, ex.Message, ex.StackTrace, "", "", "", "", "", "", "")
+            Eventos.ProcesarEventos(RutaPrincipal.EventoFTPU, Path.GetFileName(rutaDeArchivoLocal), tipoArchivoASubir, ex.Message, ex.StackTrace, "", "", "", "", "", "", "")
         End Try
 
     End Sub

@@ -3,7 +3,7 @@ Imports AlbeNia.BaseDatos
 Public Class ValidarVersionNRA
     Dim Mensaje As String = ""
 
-    Function ValidarVersion()
+    Function ValidarVersionNRA()
         Dim mostrarVersion As String = ""
 
         If Environment.Is64BitProcess Then
