@@ -17,3 +17,51 @@ if ! mariadb-admin --protocol=tcp -h 127.0.0.1 -P 3306 -ualbenia -palbenia ping 
   done
   mariadb --socket="$DATOS/mariadb.sock" -uroot -e "CREATE USER IF NOT EXISTS 'albenia'@'%' IDENTIFIED BY 'albenia'; CREATE USER IF NOT EXISTS 'albenia'@'localhost' IDENTIFIED BY 'albenia'; GRANT ALL ON *.* TO 'albenia'@'%' WITH GRANT OPTION; GRANT ALL ON *.* TO 'albenia'@'localhost' WITH GRANT OPTION; FLUSH PRIVILEGES;"
 fi
+
+# --- CUPS (parts 002/006 tests): the raw queue AlbeNiaPrueba hands each job's bytes unchanged to
+# socket://127.0.0.1:9109, where the test listens. Needs Debian's cups and cups-client.
+if ! lpstat -r 2>/dev/null | grep -q "is running"; then
+  cupsd
+  for i in $(seq 1 30); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.2; done
+fi
+lpstat -v AlbeNiaPrueba >/dev/null 2>&1 || lpadmin -p AlbeNiaPrueba -E -v socket://127.0.0.1:9109
+cancel -a AlbeNiaPrueba >/dev/null 2>&1 || true
+
+# --- FTP and SFTP (part 003 tests): vsftpd on 127.0.0.1:2121, anonymous with upload, delete and
+# rename, rooted at $DATOS/ftp (folders bajada/ and subida/); sshd on 127.0.0.1:22 with its own
+# host key. Needs Debian's vsftpd and openssh-server.
+if ! (exec 3<>/dev/tcp/127.0.0.1/2121) 2>/dev/null; then
+  mkdir -p "$DATOS/ftp/bajada" "$DATOS/ftp/subida" "$DATOS/vsftpd-vacio"
+  chown root:root "$DATOS/ftp" && chmod 755 "$DATOS/ftp" "$DATOS/vsftpd-vacio"
+  chown ftp "$DATOS/ftp/bajada" "$DATOS/ftp/subida"
+  cat > "$DATOS/vsftpd.conf" <<CONF
+listen=YES
+listen_address=127.0.0.1
+listen_port=2121
+background=YES
+seccomp_sandbox=NO
+anonymous_enable=YES
+no_anon_password=YES
+local_enable=NO
+write_enable=YES
+anon_upload_enable=YES
+anon_mkdir_write_enable=YES
+anon_other_write_enable=YES
+anon_umask=022
+anon_root=$DATOS/ftp
+secure_chroot_dir=$DATOS/vsftpd-vacio
+pasv_address=127.0.0.1
+pasv_min_port=30100
+pasv_max_port=30199
+vsftpd_log_file=$DATOS/vsftpd.log
+CONF
+  vsftpd "$DATOS/vsftpd.conf"
+  for i in $(seq 1 30); do (exec 3<>/dev/tcp/127.0.0.1/2121) 2>/dev/null && break; sleep 0.2; done
+fi
+if ! (exec 3<>/dev/tcp/127.0.0.1/22) 2>/dev/null; then
+  [ -f "$DATOS/ssh_host_ed25519_key" ] || ssh-keygen -q -t ed25519 -N '' -f "$DATOS/ssh_host_ed25519_key"
+  mkdir -p /run/sshd
+  /usr/sbin/sshd -f /dev/null -o ListenAddress=127.0.0.1 -o Port=22 \
+    -o HostKey="$DATOS/ssh_host_ed25519_key" -o PidFile="$DATOS/sshd.pid"
+  for i in $(seq 1 30); do (exec 3<>/dev/tcp/127.0.0.1/22) 2>/dev/null && break; sleep 0.2; done
+fi

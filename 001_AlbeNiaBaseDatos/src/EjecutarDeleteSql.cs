@@ -150,7 +150,7 @@ namespace AlbeNia.BaseDatos {
 
             cadenaConexion = QuitarCaracteresBD.QuitarCaracteresBS(cadenaConexion);
 
-            using (SQLiteConnection sql = new SQLiteConnection(cadenaConexion)) {
+            using (SQLiteConnection sql = new SQLiteConnection(cadenaConexion.Replace('\\', System.IO.Path.DirectorySeparatorChar))) {
 
                 try {
                     sql.Open();

@@ -158,7 +158,7 @@ namespace AlbeNia.BaseDatos {
         private DataSet EjecutarSelectSqlite(string sentenciaSQL, string conexionProcesos) {
             conexionProcesos = QuitarCaracteresBD.QuitarCaracteresBS(conexionProcesos);
 
-            using (SQLiteConnection sql = new SQLiteConnection(conexionProcesos)) {
+            using (SQLiteConnection sql = new SQLiteConnection(conexionProcesos.Replace('\\', System.IO.Path.DirectorySeparatorChar))) {
                 DataSet ds = new DataSet();
                 try {
                     sql.Open();

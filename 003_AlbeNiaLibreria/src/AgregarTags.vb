@@ -13,8 +13,8 @@ Public Class AgregarTags
         Try
             Dim EjecutarETLLocal As New EjecutarETL
             ' When the counts differ, only the entry at numeroLineaActual is passed; when they are
-            ' equal, the whole list is passed.
-            If archivoLeido.Count - 1 <> datosAModificarFechas.Count - 1 Then
+            ' equal, or no dates are given, the whole list is passed.
+            If datosAModificarFechas IsNot Nothing AndAlso archivoLeido.Count - 1 <> datosAModificarFechas.Count - 1 Then
                 archivoFinalTemp = EjecutarETLLocal.ModificarCamposENRFEVP(archivoLeido, datosAModificarFechas(numeroLineaActual))
             Else
                 archivoFinalTemp = EjecutarETLLocal.ModificarCamposENR(archivoLeido, datosAModificarFechas) ' Linea necesaria

@@ -114,7 +114,7 @@ Public Class AsignarValoresPorDefecto
             If DatosConfiguracion.Item(34).ToString = "" Then DatosConfiguracion.Item(34) = DatosConfiguracion.Item(30) 'Realizamos la recogida de las FT por dia
             If DatosConfiguracion.Item(254).ToString = "" Then DatosConfiguracion.Item(254) = False
             If DatosConfiguracion.Item(131).ToString = "" Then DatosConfiguracion.Item(131) = False
-            If DatosConfiguracion.Item(131) = "" Then DatosConfiguracion.Item(131) = False 'TABLA PRODUCTOS ASOCIADA A KPI 3
+            If DatosConfiguracion.Item(131).ToString = "" Then DatosConfiguracion.Item(131) = False 'TABLA PRODUCTOS ASOCIADA A KPI 3
             If DatosConfiguracion.Item(263).ToString = "" Then DatosConfiguracion.Item(263) = False
             If DatosConfiguracion.Item(268).ToString = "" Then DatosConfiguracion.Item(268) = False 'ACTIVACION ASCENDENTE O DESCENDENTE DE PRECIOS
             If DatosConfiguracion.Item(270).ToString = "" Then DatosConfiguracion.Item(270) = False 'FT DESACTIVADAS SUSTRAER SÓLO AL NUESTRO

@@ -41,7 +41,7 @@ Public Class ClsPDFtoForm
 
         ' Set before any check, so PDFFormPath holds the target even when conversion fails.
         ' Example: "C:\in\doc.pdf" gives "C:\in\docForm.ps".
-        _PDFFormPath = String.Format("{0}\{1}Form.ps", System.IO.Path.GetDirectoryName(_PDFPath), System.IO.Path.GetFileNameWithoutExtension(_PDFPath))
+        _PDFFormPath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(_PDFPath), System.IO.Path.GetFileNameWithoutExtension(_PDFPath) & "Form.ps")
 
         If Not System.IO.File.Exists(sPdfToPS) Then
             Error_Renamed = True

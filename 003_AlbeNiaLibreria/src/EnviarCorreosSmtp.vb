@@ -28,7 +28,7 @@ Public Class EnviarCorreosSmtp
 
             Dim listRegistrosmtp As New ArrayList
             listRegistrosmtp.Add("___________________________________________________________")
-            listRegistrosmtp.Add("Mensaje Correo:" + DateTime.Now.ToString("yyyy-MM-dd") + " " + DateTime.Now.ToString("HH:mm:ss") + " " + DateTime.Now.Millisecond)
+            listRegistrosmtp.Add("Mensaje Correo:" + DateTime.Now.ToString("yyyy-MM-dd") + " " + DateTime.Now.ToString("HH:mm:ss") + " " & DateTime.Now.Millisecond)
 
             Dim Correo As New MailMessage()
 
@@ -166,12 +166,12 @@ Public Class EnviarCorreosSmtp
                 Correo.Priority = MailPriority.High
             End If
 
-            ' Every branch of the Select below sets Credentials, and that replaces the default
-            ' credentials enabled here.
+            ' Every branch of the Select below sets Credentials, so default credentials stay off
+            ' (Mono's SmtpClient refuses to turn them on).
             Dim smtpClient As New SmtpClient With {
                 .EnableSsl = parametrosCorreo.Item(8),
                 .Port = parametrosCorreo.Item(7),
-                .UseDefaultCredentials = True,
+                .UseDefaultCredentials = False,
                 .DeliveryMethod = SmtpDeliveryMethod.Network,
                 .Host = parametrosCorreo.Item(6)
             }

@@ -340,6 +340,10 @@ Public Class GenerarCSVDesdeNR
                 If Not datosAProcesar(index).ToString.Contains("@ctc   ") Then
 
                     Try
+                        ' Each record starts blank, so a tag it lacks is not filled from the record before.
+                        For Each clave As String In paresValor.Keys.ToList()
+                            paresValor(clave) = ""
+                        Next
                         Dim datos As String() = Split(datosParaGenerarCSV(index), "|")
                         For dIndex = 0 To datos.Length - 1
                             Dim claveBusqueda As String = Split(datos(dIndex), " ")(0)

@@ -48,7 +48,7 @@ My.Computer.FileSystem.GetFiles(System.IO.Path.GetDirectoryName(NombreArchivoPDF
             Dim busquedaArchivosACopiar As Boolean = False
             files = IO.Directory.GetFiles(IO.Path.GetDirectoryName(NombreArchivoPDF), "*.pdf")
             For iteadores = 0 To files.Length - 1
-                If files(iteadores).Contains(NombreArchivoPDF) Then
+                If files(iteadores).Contains(IO.Path.GetFileName(NombreArchivoPDF)) Then
                     busquedaArchivosACopiar = True
                 End If
             Next
@@ -56,7 +56,7 @@ My.Computer.FileSystem.GetFiles(System.IO.Path.GetDirectoryName(NombreArchivoPDF
             ' Sources are deleted only when the merged file exists, so a failed merge keeps them.
             If busquedaArchivosACopiar Then
                 For iteadores = 0 To files.Length - 1
-                    If Not files(iteadores).Contains(NombreArchivoPDF) Then
+                    If Not files(iteadores).Contains(IO.Path.GetFileName(NombreArchivoPDF)) Then
                         MoverYEliminarArchivos.EliminarArchivo(files(iteadores))
                     End If
                 Next

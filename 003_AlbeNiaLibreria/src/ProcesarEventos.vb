@@ -36,6 +36,9 @@ Public Class ProcesarEventos
                 ' before encabezadoNomina is decoded, so an encoded underscore stays inside the number.
                 Dim numeroDocumento As String = encabezadoNomina.Split("_")(0).Trim().Replace("-", "").Replace("&&", "_")
                 Dim fechaHora As String = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
+                ' The document of the latest event is the one being processed: callers that only
+                ' know it as DocumentoIndiceAProcesar file their errors under the same key.
+                DocumentoIndiceAProcesar = encabezadoNomina.Split("_")(0).Trim()
                 encabezadoNomina = encabezadoNomina.Replace("&&", "_")
 
                 If dictGuardarEventoProcesamiento.ContainsKey(numeroDocumento) Then

@@ -42,12 +42,15 @@ Public Class SepararHojasPDF
                     Throw New IOException("Nombre de archivo no válido: " & identificacionCliente)
                 End If
                 Dim documento As New Document(reader.GetPageSizeWithRotation(i))
-                Dim writer As New PdfCopy(documento, File.Create(nombrearchivo))
+                ' iTextSharp.LGPLv2.Core leaves the output stream open on Close, so it is closed here.
+                Dim salida As FileStream = File.Create(nombrearchivo)
+                Dim writer As New PdfCopy(documento, salida)
                 documento.Open()
                 Dim page As PdfImportedPage = writer.GetImportedPage(reader, i)
                 writer.AddPage(page)
                 documento.Close()
                 writer.Close()
+                salida.Close()
                 nombres.Add(nombrearchivo)
 
             Catch ex As Exception

@@ -56,9 +56,9 @@ Public Class SubirAFTP
     End Sub
 
     ''' <summary>
-    ''' ftpConfigurado needs at least 12 "|" fields; indexes 1, 4, 5, 7, 10 and 11 are read. These
-    ''' reads, Login and the name pattern below run outside the Try, so a short or non-numeric
-    ''' setting throws to the caller.
+    ''' ftpConfigurado needs at least 12 "|" fields; indexes 1, 3 to 7, 10 and 11 are read. These
+    ''' reads, Connect, Login and the name pattern below run outside the Try, so a short or
+    ''' non-numeric setting throws to the caller.
     ''' </summary>
     Public Sub SubirArchivosFTP(ByVal indicesParaNombreArchivo As ArrayList, ByVal datosCorreo As ArrayList, ByVal datosParaProcesamiento As ArrayList _
                                 , numeroLineas As Integer, ftpConfigurado As String)
@@ -78,6 +78,7 @@ Public Class SubirAFTP
         Dim cliente As New FtpClient
         ' Field 1 is converted implicitly to Boolean, so it must read True, False or a number.
         cliente.PassiveMode = datosFtp(1)
+        cliente.Connect(transferTypeCode, datosFtp(3).ToString.Trim, datosFtp(6))
         cliente.Login(transferTypeCode, tipoArchivoASubirOriginal, tipoArchivoASubirCSVU)
 
         ' Setting 264 is split into lines. The first line containing "NombreArchivo" must have at
