@@ -3,15 +3,12 @@ using AlbeNia.Libreria;
 using AlbeNia.LibreriaC.Utilidades;
 using AlbeNia.Ubl2;
 using AlbeNia.Ubl2.Cac;
-using AlbeNia.Ubl2.Cbc;
 using AlbeNia.Ubl2.Ext;
-using AlbeNia.Ubl2.InvoiceL;
 using AlbeNia.Ubl2.Udt;
 using AlbeNia.UBL2.Interfaz;
 using System;
 using System.Globalization;
 using System.Linq;
-using Xmls;
 
 namespace AlbeNia.LibreriaC.FEVP
 {

@@ -1,0 +1,20 @@
+using System;
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Xml.Serialization;
+using AlbeNia.Ubl2.Udt;
+
+namespace AlbeNia.Ubl2.Cac
+{
+    [GeneratedCodeAttribute("ublxsd", "2.1.0.0")]
+    [Serializable()]
+    [DebuggerStepThrough()]
+    [DesignerCategoryAttribute("code")]
+    [XmlType(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+    public class AddressLineType
+    {
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public TextType Line { get; set; }
+    }
+}

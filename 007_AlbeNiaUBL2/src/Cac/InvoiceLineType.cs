@@ -1,0 +1,48 @@
+using System;
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Xml.Serialization;
+using AlbeNia.Ubl2.Udt;
+using AlbeNia.UBL2.Interfaz;
+
+namespace AlbeNia.Ubl2.Cac
+{
+    [GeneratedCodeAttribute("ublxsd", "2.1.0.0")]
+    [Serializable()]
+    [DebuggerStepThrough()]
+    [DesignerCategoryAttribute("code")]
+    [XmlType(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+    public class InvoiceLineType : IInvoiceLineType
+    {
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public IdentifierType ID { get; set; }
+
+        [XmlElement("Note", Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public TextType[] Note { get; set; }
+
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public QuantityType InvoicedQuantity { get; set; }
+
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public AmountType LineExtensionAmount { get; set; }
+
+        [XmlElement("InvoicePeriod", Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+        public PeriodType[] InvoicePeriod { get; set; }
+
+        public PricingReferenceType PricingReference { get; set; }
+
+        [XmlElement("AllowanceCharge", Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+        public AllowanceChargeType[] AllowanceCharge { get; set; }
+
+        [XmlElement("TaxTotal", Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+        public TaxTotalType[] TaxTotal { get; set; }
+
+        [XmlElement("WithholdingTaxTotal", Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+        public TaxTotalType[] WithholdingTaxTotal { get; set; }
+
+        public ItemType Item { get; set; }
+
+        public PriceType Price { get; set; }
+    }
+}

@@ -1,0 +1,31 @@
+using System;
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Xml.Serialization;
+using AlbeNia.Ubl2.Udt;
+
+namespace AlbeNia.Ubl2.Cac
+{
+    [GeneratedCodeAttribute("ublxsd", "2.1.0.0")]
+    [Serializable()]
+    [DebuggerStepThrough()]
+    [DesignerCategoryAttribute("code")]
+    [XmlType(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2")]
+    public class TaxSubtotalType
+    {
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public AmountType TaxableAmount { get; set; }
+
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public AmountType TaxAmount { get; set; }
+
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public MeasureType BaseUnitMeasure { get; set; }
+
+        [XmlElement(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2")]
+        public AmountType PerUnitAmount { get; set; }
+
+        public TaxCategoryType TaxCategory { get; set; }
+    }
+}

@@ -1,0 +1,27 @@
+using System;
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Xml;
+using System.Xml.Serialization;
+
+namespace AlbeNia.Ubl2.Udt
+{
+    [GeneratedCodeAttribute("ublxsd", "2.1.0.0")]
+    [Serializable()]
+    [DebuggerStepThrough()]
+    [DesignerCategoryAttribute("code")]
+    [XmlType(Namespace = "urn:oasis:names:specification:ubl:schema:xsd:UnqualifiedDataTypes-2")]
+    public class NumericType
+    {
+        [XmlText]
+        public decimal Value { get; set; }
+
+        public static implicit operator NumericType(decimal value) => new NumericType { Value = value };
+
+        /// <summary>
+        /// A null count gives no element.
+        /// </summary>
+        public static implicit operator NumericType(int? value) => value.HasValue ? new NumericType { Value = value.Value } : null;
+    }
+}
