@@ -1,8 +1,9 @@
 Imports System.Text.RegularExpressions
 
-Public Class ValidarMail
-    Public Function validar_Mail(ByVal sMail As String) As Boolean
+Public Module RegexUtilities
+    <Runtime.CompilerServices.Extension()>
+    Public Function IsValidEmail(ByVal sMail As String) As Boolean
         Return Regex.IsMatch(sMail, "^([\w-]+\.)*?[\w-]+@[\w-]+\.([\w-]+\.)*?[\w]+$")
     End Function
 
-End Class
+End Module

@@ -177,15 +177,15 @@ namespace AlbeNia.LibreriaC.FEVP
                 {
 
                     Address = CrearAddress(
-                        addressID: xmlData?.SPLAddressID,
+                        id: xmlData?.SPLAddressID,
                         cityName: xmlData?.SPLAddressCityName,
                         postalZone: xmlData?.SPLAddressPostalZone,
                         countrySubentity: xmlData?.SPLAddressCountrySubentity,
-                        cityCountrySubentityCode: xmlData?.SPLAddressCountrySubentityCode,
-                        addressLinesLine: xmlData?.SPLAAdressLineLine,
-                        IdentificationCode: xmlData?.SPLACountryIdentificationCode,
-                        CountryName: xmlData?.SPLACountryName,
-                        CountryNameLanguageID: xmlData?.SPLACNameLanguageID
+                        countrySubentityCode: xmlData?.SPLAddressCountrySubentityCode,
+                        adressLine: xmlData?.SPLAAdressLineLine,
+                        identificationCode: xmlData?.SPLACountryIdentificationCode,
+                        countryName: xmlData?.SPLACountryName,
+                        languageID: xmlData?.SPLACNameLanguageID
                     )
 
                 } : default;
@@ -204,7 +204,7 @@ namespace AlbeNia.LibreriaC.FEVP
                         CompanyID = CrearIdentifierType(
                             value: xmlData?.STSCompanyID,
                             schemeName: xmlData?.STSCompanyIDSchemeName,
-                            schemeId: xmlData?.STSCompanyIDShemeID),
+                            schemeID: xmlData?.STSCompanyIDShemeID),
 
                         TaxScheme = CrearTaxScheme(
                             id: tributeId,
@@ -247,7 +247,7 @@ namespace AlbeNia.LibreriaC.FEVP
                                                 CompanyID =  CrearIdentifierType(
                                                                 value: xmlData?.SPLECompanyID,
                                                                 schemeName: xmlData?.SPLECompanyIDSchemeName,
-                                                                schemeId: xmlData?.SPLECompanyIDShemeID),
+                                                                schemeID: xmlData?.SPLECompanyIDShemeID),
                                                 CorporateRegistrationScheme = new()
                                                                 {
                                                                     ID = xmlData?.SPLECorporateRegistrationSchemeID
@@ -269,15 +269,15 @@ namespace AlbeNia.LibreriaC.FEVP
                     // Index 0 always exists here because PartyTaxScheme was built above with
                     // exactly one element.
                     accountingSupplierParty.PartyTaxScheme[0].RegistrationAddress = CrearAddress(
-                        addressID: xmlData?.STSPLID,
+                        id: xmlData?.STSPLID,
                         cityName: xmlData?.STSPLCityName,
                         postalZone: xmlData?.STSPLPostalZone,
                         countrySubentity: xmlData?.STSPLCountrySubentity,
-                        cityCountrySubentityCode: xmlData?.STSPLCountrySubentityCode,
-                        addressLinesLine: regimeLine,
-                        IdentificationCode: xmlData?.STSPLCountryCode,
-                        CountryName: xmlData?.STSPLCountryName,
-                        CountryNameLanguageID: xmlData?.STSPLCountryNameLanguageID
+                        countrySubentityCode: xmlData?.STSPLCountrySubentityCode,
+                        adressLine: regimeLine,
+                        identificationCode: xmlData?.STSPLCountryCode,
+                        countryName: xmlData?.STSPLCountryName,
+                        languageID: xmlData?.STSPLCountryNameLanguageID
                         );
                 }
 
@@ -313,10 +313,10 @@ namespace AlbeNia.LibreriaC.FEVP
 
                 accountingSupplierParty.Contact = CrearContact(
                     name: xmlData?.SPLECRSName,
-                    telephone: xmlData?.SPCTelephone,
+                    telefono: xmlData?.SPCTelephone,
                     telefax: xmlData?.SPCTelefax,
-                    electronicMail: xmlData?.SPCElectronicMail,
-                    notesLines: PCNotes);
+                    emailElectronico: xmlData?.SPCElectronicMail,
+                    note: PCNotes);
 
             }
             catch (Exception ex)

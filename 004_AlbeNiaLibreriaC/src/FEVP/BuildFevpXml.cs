@@ -1241,7 +1241,7 @@ namespace AlbeNia.LibreriaC.FEVP
                         };
                     }
 
-                    invoiceLine[i] = new ()
+                    invoiceLine[i] = new InvoiceLineType()
                     {
                         InvoicedQuantity = this.CerateInvoiceQuantity(quantityUnitCode, this.datosXML?.ILInvoicedQuantityValue?.ElementAtOrDefault(i)),
                         InvoicePeriod = invoicePeriod == null ? null : new PeriodType[] { invoicePeriod },
@@ -1269,7 +1269,7 @@ namespace AlbeNia.LibreriaC.FEVP
             {
                 for (int i = 0; i < creditNoteLine.Length; i++)
                 {
-                    creditNoteLine[i] = new ()
+                    creditNoteLine[i] = new CreditNoteLineType()
                     {
                         CreditedQuantity = this.CerateInvoiceQuantity(this.datosXML.ILInvoicedQuantityUnitCode[i], this.datosXML.ILInvoicedQuantityValue[i]),
                     };
@@ -1289,7 +1289,7 @@ namespace AlbeNia.LibreriaC.FEVP
             {
                 try
                 {
-                    debitNoteLine[i] = new ()
+                    debitNoteLine[i] = new DebitNoteLineType()
                     {
                         DebitedQuantity = this.CerateInvoiceQuantity(this.datosXML.ILInvoicedQuantityUnitCode[i], this.datosXML.ILInvoicedQuantityValue[i]),
                     };

@@ -522,9 +522,9 @@ namespace AlbeNia.LibreriaC.FEVP
                         countrySubentity: xmlData.DeliveryCountrySubentity,
                         countrySubentityCode: xmlData.DeliveryCountrySubentityCode,
                         adressLine: deliveryAddress,
-                        countryIdentificationCode: xmlData.DeliveryCountryCode,
+                        identificationCode: xmlData.DeliveryCountryCode,
                         countryName: xmlData.DeliveryCountryName,
-                        countryNameLanguageID: xmlData.DeliveryCountryNameLanguageID);
+                        languageID: xmlData.DeliveryCountryNameLanguageID);
                 }
 
                 delivery.DeliveryParty = xmlData.DPTSRegistrationName == null ? null : CrearDeliveryParty();

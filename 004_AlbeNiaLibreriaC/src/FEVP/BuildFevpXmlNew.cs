@@ -87,7 +87,7 @@ namespace AlbeNia.LibreriaC.FEVP {
             return null;
         }
 
-        private IdentifierType CrearIdentifierType(string value, string schemeName, string schemeID, string schemeAgencyID, string schemeAgencyName)
+        private IdentifierType CrearIdentifierType(string value, string schemeName, string schemeID, string schemeAgencyID = null, string schemeAgencyName = null)
         {
             try
             {
@@ -198,7 +198,7 @@ namespace AlbeNia.LibreriaC.FEVP {
             }
         }
 
-        private CodeType CrearCodeType(string value, string listName, string listAgencyID, string listAgencyName, string listSchemeURI)
+        private CodeType CrearCodeType(string value, string listName = null, string listAgencyID = null, string listAgencyName = null, string listSchemeURI = null)
         {
             if (string.IsNullOrWhiteSpace(value))
             {

@@ -1,6 +1,5 @@
 using AlbeNia.LibreriaC.AWS;
 using AlbeNia.LibreriaC.AWS.Modelos;
-using AlbeNia.LibreriaC.Modelos.ConfigSetting;
 using AlbeNia.LibreriaC.Modelos.TablasBaseDatos;
 using System;
 using System.Collections.Generic;
@@ -9,6 +8,7 @@ using System.Linq;
 using AlbeNia.LibreriaC.Utilidades;
 using AlbeNia.LibreriaC.MSAWS.Modelos;
 using AlbeNia.BaseDatos;
+using AlbeNia.Libreria;
 using static AlbeNia.Libreria.GuardarEventosProcesamiento;
 
 

@@ -13,8 +13,8 @@ namespace AlbeNia.LibreriaC.MSAWS
         {
             try
             {
-                string cak = AlbeNia.LibreriaC.MSAWS.EncriptarSHA256.Encrypt("AWS_ACCESS_KEY_ID_PLACEHOLDER", "ENCRYPTION_KEY_PLACEHOLDER");
-                string skak = AlbeNia.LibreriaC.MSAWS.EncriptarSHA256.Encrypt("AWS_SECRET_ACCESS_KEY_PLACEHOLDER", "ENCRYPTION_KEY_PLACEHOLDER");
+                string cak = AlbeNia.Libreria.EncriptarSHA256.Encrypt("AWS_ACCESS_KEY_ID_PLACEHOLDER", "ENCRYPTION_KEY_PLACEHOLDER");
+                string skak = AlbeNia.Libreria.EncriptarSHA256.Encrypt("AWS_SECRET_ACCESS_KEY_PLACEHOLDER", "ENCRYPTION_KEY_PLACEHOLDER");
 
                 Console.WriteLine(cak);
                 Console.WriteLine(skak);

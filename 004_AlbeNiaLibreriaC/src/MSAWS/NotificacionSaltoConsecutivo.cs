@@ -74,7 +74,7 @@ namespace AlbeNia.LibreriaC.MSAWS
             {
 
                 ProcesarEventos evento = new();
-                _ = evento.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _", "",
+                evento.ProcesarEventos(RutaPrincipal.EventoError, "", "_ _ _ _", "",
                 e.Message, e.StackTrace, "", "",
                 "", "", "", "");
                 EscribirArchivosLogs.EscribirError($"{e.Message} / {e.StackTrace}", "NotificacionRechazados");
@@ -388,7 +388,7 @@ namespace AlbeNia.LibreriaC.MSAWS
             catch (Exception e)
             {
                 ProcesarEventos evento = new();
-                _ = evento.ProcesarEventos(RutaPrincipal.EventoCorreo, "", "_ _ _ _", "",
+                evento.ProcesarEventos(RutaPrincipal.EventoCorreo, "", "_ _ _ _", "",
                 e.Message, e.StackTrace, "", "",
                 "", "", "", "");
             }
@@ -414,7 +414,7 @@ namespace AlbeNia.LibreriaC.MSAWS
             // and {3} the window bounds, {4} the table.
             string plantillaCorreo = string.Format(plantillaHtml!, configuracion.empresaIdentificador, cantidad, $"{ahora.AddDays(-1):yyyy-MM-dd} 00:00:00", $"{ahora:yyyy-MM-dd} 00:00:00", mensajeCuerpo);
 
-            EnviarCorreos correo = new(correoEnvio!, configuracion.direccionesCorreoDestino!, correoAdjunto: null, correoAdjuntoNombreAlterno: null, asunto, plantillaCorreo, rutaCarpetaTemporal: null, correoConfirmacionLeido: configuracionEmail[7]!, correoConfirmacionEntrega: configuracionEmail[6]!, nombre: configuracionEmail[2]!, "Notificación FEVP", unidadNegocio: null);
+            EnviarCorreos correo = new(correoEnvio!, configuracion.direccionesCorreoDestino!, null, null, asunto, plantillaCorreo, null, configuracionEmail[7]!, configuracionEmail[6]!, configuracionEmail[2]!, "Notificación FEVP");
             // A first field containing "SMTP" sends by SMTP; any other value uses the API.
             if (configuracionEmail[0]!.Contains("SMTP"))
             {

@@ -1,10 +1,7 @@
 using GemBox.Pdf;
-using AlbeNia.Comprimidos;
 using AlbeNia.LibreriaC;
 using AlbeNia.LibreriaC.AWS;
 using AlbeNia.LibreriaC.AWS.Modelos;
-using AlbeNia.LibreriaC.GenerarPDF;
-using AlbeNia.LibreriaC.Gestor_impresion_AWS;
 using AlbeNia.LibreriaC.Modelos.TablasBaseDatos;
 using AlbeNia.LibreriaC.MSAWS.Modelos;
 using AlbeNia.LibreriaC.Utilidades;
@@ -20,7 +17,6 @@ using System.IO;
 using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
-using static AlbeNia.Comprimidos.Comprimir;
 
 namespace AlbeNia.LibreriaC.MSAWS
 {

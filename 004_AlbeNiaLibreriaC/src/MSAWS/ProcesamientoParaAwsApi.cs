@@ -500,7 +500,7 @@ namespace AlbeNia.LibreriaC.MSAWS
             // example, "facturas/" with carpetaAuxiliar becomes "facturasProcesados/2024/...".
             rutaDestino = rutaDestino.SafeSubstring(0, rutaDestino.Length - 1) + carpetaAuxiliar;
 
-            EscribirArchivosLogs logs = new EscribirArchivosLogs();
+            AlbeNia.Libreria.EscribirArchivosLogs logs = new AlbeNia.Libreria.EscribirArchivosLogs();
             // The ProcesoActivo-Subir_ marker written here is removed after the loop by a name
             // rebuilt the same way. Both names must stay in step.
             logs.EscribirError(rutaDestino, "ProcesoActivo-Subir_" + rutaDestino.Replace("/", "-"));

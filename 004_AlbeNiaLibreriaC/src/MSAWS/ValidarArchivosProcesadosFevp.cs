@@ -5,7 +5,6 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using EscribirArchivosLogs = AlbeNia.LibreriaC.Utilidades.EscribirArchivosLogs;
 namespace AlbeNia.LibreriaC.MSAWS
 {
     public class ValidarArchivosProcesadosFevp
@@ -232,8 +231,8 @@ namespace AlbeNia.LibreriaC.MSAWS
                         // file is removed.
                         if (!Directory.Exists(directorioEntrada) || !Directory.Exists(directorioSalida))
                         {
-                            var rutaLog = LeerArchivos.LeerArchivoAString(RutaPrincipal.RutaConfigOConfigMSAWS + "RutaLog.ini");
-                            var rutaErrores = Path.Combine(rutaLog, tipo + ruta.Replace(" ", "") + ".txt");
+                            var rutaLogErrores = LeerArchivos.LeerArchivoAString(RutaPrincipal.RutaConfigOConfigMSAWS + "RutaLog.ini");
+                            var rutaErrores = Path.Combine(rutaLogErrores, tipo + ruta.Replace(" ", "") + ".txt");
                             MoverYEliminarArchivos.EliminarArchivo(rutaErrores);
                             continue;
                         }

@@ -5,8 +5,6 @@ using AlbeNia.BaseDatos;
 using AlbeNia.Libreria;
 using System.Data.SqlClient;
 using AlbeNia.LibreriaC.Utilidades;
-using AlbeNia.LibreriaC.Modelos.Base;
-using AlbeNia.LibreriaC.Utilidades.Exceptions;
 using AlbeNia.LibreriaC.Modelos.TablasBaseDatos;
 
 namespace AlbeNia.LibreriaC.MSAWS

@@ -22,7 +22,7 @@ namespace AlbeNia.LibreriaC.Utilidades
         /// <summary>
         /// Lee un archivo a un string
         /// </summary>
-        public static string LeerArchivoAString(string rutaArchivo, Encoding codificacion = null)
+        public static string LeerArchivoAString(this string rutaArchivo, Encoding codificacion = null)
         {
             try
             {
@@ -44,7 +44,7 @@ namespace AlbeNia.LibreriaC.Utilidades
             return string.Empty;
         }
 
-        public static Dictionary<string, string> LeerArchivoADiccionario(string rutaArchivo, string separadorTexto, string separadorLinea)
+        public static Dictionary<string, string> LeerArchivoADiccionario(string rutaArchivo, string separadorTexto = "\r\n", string separadorLinea = "=")
         {
             var datosARetornar = new Dictionary<string, string>();
             try
@@ -85,7 +85,7 @@ namespace AlbeNia.LibreriaC.Utilidades
             return ArchivoAProcesar;
         }
 
-        public static List<string> LeerArchivoALista(string rutaArchivo, Encoding codificacion = null)
+        public static List<string> LeerArchivoALista(this string rutaArchivo, Encoding codificacion = null)
         {
             try
             {
