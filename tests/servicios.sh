@@ -65,3 +65,15 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/22) 2>/dev/null; then
     -o HostKey="$DATOS/ssh_host_ed25519_key" -o PidFile="$DATOS/sshd.pid"
   for i in $(seq 1 30); do (exec 3<>/dev/tcp/127.0.0.1/22) 2>/dev/null && break; sleep 0.2; done
 fi
+
+# --- Hosts that the code names (database servers, the SMTP relay) resolve to this machine, and
+# the MariaDB users of the code's own connection strings exist with their (placeholder) passwords.
+for h in db-server.example config-db.example db-procesamiento.example bd-procesamiento.example svrsql.example svrpruebas.example smtp.dreamhost.com; do
+  grep -q "[[:space:]]$h\$" /etc/hosts || echo "127.0.0.1 $h" >> /etc/hosts
+done
+mariadb --protocol=tcp -h 127.0.0.1 -P 3306 -ualbenia -palbenia -e "
+  DROP USER IF EXISTS ''@'localhost'; DROP USER IF EXISTS ''@'$(hostname)';
+  CREATE USER IF NOT EXISTS 'appadmin'@'%' IDENTIFIED BY '<password>'; GRANT ALL ON *.* TO 'appadmin'@'%';
+  CREATE USER IF NOT EXISTS 'appreader'@'%' IDENTIFIED BY '<password>'; GRANT ALL ON *.* TO 'appreader'@'%';
+  CREATE USER IF NOT EXISTS '<usuario>'@'%' IDENTIFIED BY '<contrasena>'; GRANT ALL ON *.* TO '<usuario>'@'%';
+  CREATE USER IF NOT EXISTS 'usuario_config'@'%' IDENTIFIED BY '<PASSWORD>'; GRANT ALL ON *.* TO 'usuario_config'@'%';"
