@@ -77,3 +77,21 @@ mariadb --protocol=tcp -h 127.0.0.1 -P 3306 -ualbenia -palbenia -e "
   CREATE USER IF NOT EXISTS 'appreader'@'%' IDENTIFIED BY '<password>'; GRANT ALL ON *.* TO 'appreader'@'%';
   CREATE USER IF NOT EXISTS '<usuario>'@'%' IDENTIFIED BY '<contrasena>'; GRANT ALL ON *.* TO '<usuario>'@'%';
   CREATE USER IF NOT EXISTS 'usuario_config'@'%' IDENTIFIED BY '<PASSWORD>'; GRANT ALL ON *.* TO 'usuario_config'@'%';"
+
+# --- AWS S3 and SQS (part 004/010 tests): the moto server on 127.0.0.1:5000 (Python's moto, which
+# this machine kind ships). The tests point the AWS SDK at it with AWS_ENDPOINT_URL.
+if ! (exec 3<>/dev/tcp/127.0.0.1/5000) 2>/dev/null; then
+  (nohup python3 -m moto.server -H 127.0.0.1 -p 5000 >"$DATOS/moto.log" 2>&1 &)
+  for i in $(seq 1 60); do (exec 3<>/dev/tcp/127.0.0.1/5000) 2>/dev/null && break; sleep 0.5; done
+fi
+
+# --- PuertosAbiertos (part 004/010 tests) probes s3.amazonaws.com:4430: it resolves to this machine too.
+grep -q "[[:space:]]s3.amazonaws.com\$" /etc/hosts || echo "127.0.0.1 s3.amazonaws.com" >> /etc/hosts
+
+# --- X display (part 009 tests): the WinForms windows need one; Xvfb on :99. The test run must
+# have DISPLAY=:99 in its environment. Needs Debian's xvfb.
+if ! pgrep -f "Xvfb :99" >/dev/null; then
+  rm -f /tmp/.X11-unix/X99 /tmp/.X99-lock
+  (Xvfb :99 -screen 0 1280x1024x24 -nolisten tcp >"$DATOS/xvfb.log" 2>&1 &)
+  for i in $(seq 1 50); do [ -S /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
+fi

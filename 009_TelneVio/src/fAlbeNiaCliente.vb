@@ -250,7 +250,8 @@ Public Class fAlbeNiaCliente
     ''' </summary>
     Public Function QuitarCaracteresParaTagsArchivo(cadena As String)
         Dim cadenaCorr As String = cadena
-        cadenaCorr = cadenaCorr.Replace("/", "-")
+        ' Where "/" separates folders (Unix) it stays.
+        If IO.Path.DirectorySeparatorChar <> "/"c Then cadenaCorr = cadenaCorr.Replace("/", "-")
         cadenaCorr = cadenaCorr.Replace("#", "")
         cadenaCorr = cadenaCorr.Replace("°", "")
         cadenaCorr = cadenaCorr.Replace("?", "")

@@ -42,7 +42,7 @@ Public Class fPrincipal
             Case "Telnevex"
                 mostrar.Mostrar(fTelnevexFactura, pnlFormularios)
             Case "QuasaDex"
-                mostrar.Mostrar(fQuasaDex, pnlFormularios)
+                mostrar.Mostrar(fQuasaDexVisualizacion, pnlFormularios)
             Case "Buscar PDF"
                 mostrar.Mostrar(fBuscarPDF, pnlFormularios)
             Case "BelriLioCheque"
@@ -53,6 +53,8 @@ Public Class fPrincipal
                 mostrar.Mostrar(fAlbeNiaCliente, pnlFormularios)
             Case "Impresion Documentos"
                 mostrar.Mostrar(fImpresionDocumentos, pnlFormularios)
+            Case "RalmeVio"
+                mostrar.Mostrar(fRalmeVio, pnlFormularios)
         End Select
     End Sub
 
@@ -87,8 +89,9 @@ Public Class fPrincipal
     ''' the previous text color.
     ''' </summary>
     Public Sub MostrarMensajes(mensaje As String, tipoMensaje As String)
-        ' Lets pending window messages be processed before the label changes.
-        System.Windows.Forms.Application.DoEvents()
+        ' Lets pending window messages be processed before the label changes. Not once the window
+        ' is closed: under Mono, DoEvents would take the message that ends the program.
+        If Not IsDisposed Then System.Windows.Forms.Application.DoEvents()
         tssMensajeError.BackColor = Color.Transparent
         Select Case tipoMensaje
             Case "Error"
@@ -126,7 +129,7 @@ Public Class fPrincipal
             Case "MelneDor Cheque Masivo"
                 Mensaje = fMelneDorChequeMasivo.AsignarDatosACheques
                 If Mensaje.Contains("Error") Then
-                    MostrarMensajes("Error", Mensaje)
+                    MostrarMensajes(Mensaje, "Error")
                 Else
                     Me.Close()
                 End If
@@ -165,6 +168,12 @@ Public Class fPrincipal
             Case "Telnevex Venezuela"
 
                 Mensaje = fTelnevexFacturaVenezuela.imprimirArchivo
+
+            Case "Impresion Documentos"
+                Mensaje = fImpresionDocumentos.imprimirArchivo
+
+            Case "RalmeVio"
+                Mensaje = fRalmeVio.EscribirArchivo
         End Select
         ' An empty Mensaje is reported as success. Any other text is shown as is. Both use the
         ' warning style.
@@ -211,7 +220,7 @@ Public Class fPrincipal
             Case "MelneDor Cheque Masivo"
                 Mensaje = fMelneDorChequeMasivo.AsignarDatosACheques
                 If Mensaje.Contains("Error") Then
-                    MostrarMensajes("Error", Mensaje)
+                    MostrarMensajes(Mensaje, "Error")
                 Else
                     Me.Close()
                 End If
@@ -250,6 +259,12 @@ Public Class fPrincipal
             Case "Telnevex Venezuela"
 
                 Mensaje = fTelnevexFacturaVenezuela.imprimirArchivo
+
+            Case "Impresion Documentos"
+                Mensaje = fImpresionDocumentos.imprimirArchivo
+
+            Case "RalmeVio"
+                Mensaje = fRalmeVio.EscribirArchivo
         End Select
         If Mensaje = "" Then
             MostrarMensajes("Proceso -" & NombreProceso & "- Finalizado con Exito...", "Warnning")
