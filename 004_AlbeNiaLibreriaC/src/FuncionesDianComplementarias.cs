@@ -399,13 +399,44 @@ namespace AlbeNia.LibreriaC
             return resultado;
         }
 
+        /// <summary>
+        /// Deja en GuardarEventosProcesamiento los datos de seguridad del obligado con que los
+        /// constructores de XML calculan CUFE/CUDE, el código de seguridad y el bloque DATA: la fila
+        /// de la tabla Resoluciones (que llenan ConsultarResolucionesDIAN y SincronizarRDSConSQLite
+        /// desde la configuración de seguridad y la DIAN) de esa resolución y prefijo o, si no la
+        /// hay (notas), la más reciente del obligado. Sin fila quedan vacíos.
+        /// </summary>
+        public void CargarDatosResolucion(string nitObligado, string resolucionNumero, string prefijo)
+        {
+            ResolucionesDTO resolucion = null;
+            try
+            {
+                OperacionesBaseDatos operacionesBD = new OperacionesBaseDatos(GuardarEventosProcesamiento.CadenaConexionConfigPrd.Split('|')[1]);
+                resolucion = operacionesBD.SelectUnico<ResolucionesDTO>("SELECT ObligadoNit,ResolucionNumero,ResolucionPrefijo,ResolucionClaveTecnica,ResolucionCertificado,ResolucionCertificadoClave,ResolucionPINSoftware,ResolucionIdSoftware,ResolucionCodigoPPP,ResolucionSetId FROM Resoluciones WHERE ObligadoNit=@parametro1 ORDER BY (ResolucionNumero=@parametro2 AND ResolucionPrefijo=@parametro3) DESC, ResolucionFechaInicio DESC LIMIT 1;", nitObligado ?? "", resolucionNumero ?? "", prefijo ?? "");
+            }
+            catch (Exception ex)
+            {
+                Eventos.ProcesarEventos(RutaPrincipal.EventoFacturaElectronica, "", GuardarEventosProcesamiento.DocumentoIndiceAProcesar + "_ _ _ _", "", ex.Message, ex.StackTrace);
+            }
+
+            GuardarEventosProcesamiento.IdEmpresa = resolucion?.ObligadoNit ?? "";
+            GuardarEventosProcesamiento.SoftwareProviderID = resolucion?.ObligadoNit ?? "";
+            GuardarEventosProcesamiento.documentoClaveTecnica = GuardarEventosProcesamiento.TechKey = resolucion?.ResolucionClaveTecnica ?? "";
+            GuardarEventosProcesamiento.documentoPinSoftware = GuardarEventosProcesamiento.PinSoftware = resolucion?.ResolucionPINSoftware ?? "";
+            GuardarEventosProcesamiento.IdSoftware = resolucion?.ResolucionIdSoftware ?? "";
+            GuardarEventosProcesamiento.SetID = resolucion?.ResolucionSetId ?? "";
+            GuardarEventosProcesamiento.CodigoPPP = resolucion?.ResolucionCodigoPPP ?? "";
+            GuardarEventosProcesamiento.CertificadoFirma = resolucion?.ResolucionCertificado ?? "";
+            GuardarEventosProcesamiento.CertificadoContrasena = resolucion?.ResolucionCertificadoClave ?? "";
+        }
+
         public bool EsContingenciaDIANFEVP()
         {
             bool contingencia;
 
             try
             {
-                var archivoContingenciaDian = Path.Combine(RutaPrincipal.RutaConfigOTimer, "ContingenciaDian.ini");
+                var archivoContingenciaDian = RutaPrincipal.RutaConfigOTimer.Replace("Timer.ini", "ContingenciaDian.ini");
                 contingencia = File.Exists(archivoContingenciaDian);
 
             }

@@ -59,7 +59,7 @@ public static class Program
             case "MoverArchivosAPublicar": MoverArchivosAPublicar.MoverArchivosAAlbeNiaWebDesdeCarpeta(); break;
             case "ConsultarResolucionesDIAN": new ConsultarProcesoNRA().ConsultarProceso(a(0)); new ConsultarResolucionesDIAN().ConsultarResoluciones(); break;
             case "AutomatizarConsultaResolucionesDian": new AutomatizarConsultaResolucionesDian(a(0), a(1)).IniciarProcesamiento(a(0)); break;
-            case "ResolucionGenericaNominaElectronica": new ResolucionGenericaNominaElectronica(a(0), a(1)); break;
+            case "ResolucionGenericaNominaElectronica": new ResolucionGenericaNominaElectronica(a(0), a(1)).IniciarProcesamiento(a(0)); break;
             case "OperacionRespuestaAPI": new OperacionRespuestaAPI(a(0)).IniciarProcesamiento().GetAwaiter().GetResult(); break;
 
             // Notices

@@ -36,7 +36,7 @@ namespace ApiNRA
                 : new Dictionary<string, object> { ["OperationCode"] = "301", ["OperationDescription"] = "NIT " + m.Groups["nit"].Value + " sin rangos de numeración autorizados.", ["NumberRangeResponse"] = new object[0] }))
             && Registrar("POST", "nra/SendENR/(?<empresa>[^/]+)/(?<archivo>[^/]+)/(?<ext>[^/]+)", (s, sol, m) => sol.Bytes.Length == 0
                 ? Tuple.Create(400, Json(new { Message = "Archivo vacío." }))
-                : Ok(new { Identificador = m.Groups["empresa"].Value, Archivo = m.Groups["archivo"].Value + "." + m.Groups["ext"].Value, Estado = "Recibido" }));
+                : Ok(new { Identificador = m.Groups["empresa"].Value, Archivo = m.Groups["archivo"].Value + "." + m.Groups["ext"].Value, Estado = "Procesado Correctamente" }));
 
         /// <summary>Registers a numbering range that DIAN authorized for a NIT (what Resoluciones/{nit} answers).</summary>
         public void AgregarRango(string nit, string resolucion, string prefijo, long desde, long hasta, string validoDesde, string validoHasta, string claveTecnica)

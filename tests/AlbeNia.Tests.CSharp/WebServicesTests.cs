@@ -18,7 +18,8 @@ public sealed class ServidorDMSFixture : IDisposable
     public void Dispose() => servidor.Stop();
 }
 
-public class WebServicesTests : IClassFixture<ServidorDMSFixture>
+[Collection("DMS")]
+public class WebServicesTests
 {
     private readonly string datos;
     public WebServicesTests(ServidorDMSFixture f) => datos = f.Datos;

@@ -101,6 +101,7 @@ namespace AlbeNia.LibreriaC.Email
                         if (c.Contains("NombreXML:"))
                         {
                             nombreXML = c.Split(':')[1].Trim();
+                            rutaFiles = "," + Path.Combine(RutaPrincipal.DatosConfiguracion[97] as string, nombreXML);
                             break;
                         }
                     }
@@ -111,7 +112,7 @@ namespace AlbeNia.LibreriaC.Email
                 throw;
             }
 
-            return rutaFiles;
+            return rutaArchivo + rutaFiles;
         }
     }
 }

@@ -139,6 +139,10 @@ namespace AlbeNia.LibreriaC.Email
                 }
                 else
                 {
+                    // The HTML also goes as the body: Mono's SmtpClient sends a lone alternate
+                    // view as the plain body and drops its linked images.
+                    mensaje.IsBodyHtml = true;
+                    mensaje.Body = ParametrosEnvioCorreo["Mensaje"];
                     mensaje.AlternateViews.Add(
                         AdjuntarImagenesACuerpoMensaje(ParametrosEnvioCorreo["Mensaje"],
                             ParametrosEnvioCorreo["ImagenesAdjuntasMensaje"].Split(new[] { '|' },

@@ -38,6 +38,7 @@ namespace AlbeNia.LibreriaC.FEVP
             this.documentType = tipoDeDocumento;
             this.parametrosConfiguradosSeguridadDict = parametrosConfiguradosSeguridadDict;
             this.xmlFileRoute = rutaArchivoXML;
+            new FuncionesDianComplementarias().CargarDatosResolucion(valoresXML?.STSCompanyID, valoresXML?.InvoiceAuthorization, valoresXML?.Prefix);
         }
 
         public void BuildXml()

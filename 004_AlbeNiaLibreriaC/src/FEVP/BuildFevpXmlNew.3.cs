@@ -132,6 +132,7 @@ public partial class BuildFevpXmlNew
         this.documentType = tipoDeDocumento;
         this.softwareEnviarDian = softwareEnviarDian;
         this.xmlFileRoute = xmlFileRoute;
+        new FuncionesDianComplementarias().CargarDatosResolucion(valoresXML?.STSCompanyID, valoresXML?.InvoiceAuthorization, valoresXML?.Prefix);
     }
 
     /// <summary>

@@ -84,7 +84,7 @@ namespace AlbeNia.LibreriaC.FEVP
                 electronicInvoiceDto.DespatchDocumentReferenceID = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAG02");
                 electronicInvoiceDto.DespatchDocumentReferenceIssueDate = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAG03");
                 electronicInvoiceDto.ReceiptDocumentReferenceID = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAH02");
-                electronicInvoiceDto.ReceiptDocumentReferenceIssueDate = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAH02");
+                electronicInvoiceDto.ReceiptDocumentReferenceIssueDate = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAH03");
                 electronicInvoiceDto.AdditionalDocumentReferenceID = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAI02");
                 electronicInvoiceDto.AdditionalDocumentReferenceIssueDate = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAI05");
                 electronicInvoiceDto.AdditionalDocumentReferenceDocumentTypeCode = ProcesarDiccionarios.ExtractListValueFromDictionaty(dataDictionary, "FAI06");

@@ -12,12 +12,14 @@ namespace AlbeNia.LibreriaC.FTP
         /// <summary>
         /// Método para conectarse a un FTP con la libreria BytesRoad.Net.
         /// </summary>
+        /// <param name="servidorFTP">Servidor FTP.</param>
+        /// <param name="puertoFTP">Puerto del servidor FTP.</param>
         /// <param name="usuarioFTP">Usuario de acceso al FTP.</param>
         /// <param name="contrasenaFTP">Contraseña de acceso al FTP.</param>
         /// <param name="timeOut">Tiempo de conexion en MS.</param>
         /// <param name="modoActivo">True si el modo es: FtpConnectionMode.Passive, False si el modo es: FtpConnectionMode.Active.</param>
         /// <returns>"Conexión establecida con exito." si puede conectarse, retorna mensaje de error si presenta alguna falla en la conexión.</returns>
-        public string ConectarFTP(string usuarioFTP, string contrasenaFTP, int timeOut, bool modoActivo)
+        public string ConectarFTP(string servidorFTP, int puertoFTP, string usuarioFTP, string contrasenaFTP, int timeOut, bool modoActivo)
         {
             try
             {
@@ -29,6 +31,7 @@ namespace AlbeNia.LibreriaC.FTP
                 };
 
                 // Login blocks for up to timeOut milliseconds.
+                ftpDestino.Connect(timeOut, servidorFTP, puertoFTP);
                 ftpDestino.Login(timeOut, usuarioFTP, contrasenaFTP);
 
                 return "Conexión establecida con exito.";

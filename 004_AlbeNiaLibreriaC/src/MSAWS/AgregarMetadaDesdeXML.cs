@@ -280,9 +280,9 @@ namespace AlbeNia.LibreriaC.MSAWS
             {
                 foreach (var pdf in archivosFiltradopdf)
                 {
-                    // Paths are split only on '\\', so a path with fewer than three parts throws
+                    // Paths are split on '\\' or '/', so a path with fewer than three parts throws
                     // here and ends the pairing for the whole folder.
-                    string numeroActualizado = pdf.Split('\\')[pdf.Split('\\').Length - 3];
+                    string numeroActualizado = pdf.Split('\\', '/')[pdf.Split('\\', '/').Length - 3];
                     string numerofactura = Path.GetFileName(pdf).Split('-')[1].Split('_')[0].Trim();
                     if (!DictinarioAsociacionPDFyXML.ContainsKey(numeroActualizado + "_" + numerofactura))
                     {
@@ -291,7 +291,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                 }
                 foreach (var xml in archivosFiltradoxml)
                 {
-                    string numeroActualizado = xml.Split('\\')[xml.Split('\\').Length - 3];
+                    string numeroActualizado = xml.Split('\\', '/')[xml.Split('\\', '/').Length - 3];
                     if (Path.GetFileName(xml).StartsWith("ad") || Path.GetFileName(xml).StartsWith("face_f") || Path.GetFileName(xml).StartsWith("face_nc") || Path.GetFileName(xml).StartsWith("face_nd"))
                     {
                         string xmlApplicationResponse = LeerArchivos.LeerArchivoAString(xml);

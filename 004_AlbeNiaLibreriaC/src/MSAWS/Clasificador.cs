@@ -212,9 +212,9 @@ namespace AlbeNia.LibreriaC.MSAWS
                 var carpetasIdentificadores = Directory.GetDirectories(rutaBase, "*", SearchOption.AllDirectories);
                 foreach (var empresaId in carpetasIdentificadores)
                 {
-                    // The last folder segment, split on '\\', is taken as the company id. Only
+                    // The last folder segment, split on '\\' or '/', is taken as the company id. Only
                     // folders whose name is all digits are registered.
-                    var idEmpresa = empresaId.Split('\\').Last();
+                    var idEmpresa = empresaId.Split('\\', '/').Last();
 
                     try
                     {

@@ -71,7 +71,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                              '{EscaparSql(resolucionClaveTecnica)}',
                              '{EscaparSql(certificadoId)}',
                              '{EscaparSql(certificadoClave)}',
-                             '{DateTime.Now.ToString("yyyy-MM-dd") + DateTime.Now.ToString("HH:mm:ss")}',
+                             '{DateTime.Now.ToString("yyyy-MM-dd") + " " + DateTime.Now.ToString("HH:mm:ss")}',
                              '{EscaparSql(resolucionPINSoftware)}',
                              '{EscaparSql(resolucionIdSoftware)}',
                              '{EscaparSql(resolucionCodigoPPP)}',
@@ -165,7 +165,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                              '{EscaparSql(resolucionClaveTecnica)}',
                              '{EscaparSql(certificadoId)}',
                              '{EscaparSql(certificadoClave)}',
-                             '{DateTime.Now.ToString("yyyy-MM-dd") + DateTime.Now.ToString("HH:mm:ss")}',
+                             '{DateTime.Now.ToString("yyyy-MM-dd") + " " + DateTime.Now.ToString("HH:mm:ss")}',
                              '{EscaparSql(resolucionPINSoftware)}',
                              '{EscaparSql(resolucionIdSoftware)}',
                              '{EscaparSql(resolucionCodigoPPP)}',
@@ -197,7 +197,7 @@ namespace AlbeNia.LibreriaC.MSAWS
         }
 
         public void ConsultarResoluciones(string[] parametrosConfiguracion, string cadenaConexionSQLite,
-            string cadenaConexionAWS)
+            string cadenaConexionAWS, bool soloGenericas = false)
         {
             try
             {
@@ -207,12 +207,13 @@ namespace AlbeNia.LibreriaC.MSAWS
                     Path.Combine(RutaPrincipal.RutaConfigOFacturaElectronicaVP,
                         "Certificados\\" + certificadoId));
 
-                RespuestaResolucion respuesta =
+                // soloGenericas skips DIAN and registers only the generic ranges (ResolucionGenericaNominaElectronica).
+                RespuestaResolucion respuesta = soloGenericas ? new RespuestaResolucion { OperationCode = "100", NumberRangeResponse = new NumberRange[0] } :
                     EnvioXML_DIAN_API.ConsultarRangosResolucion(parametrosConfiguracion[0]);
 
                 if (respuesta?.OperationCode == "100")
                 {
-                    if (respuesta.NumberRangeResponse.Length != 0)
+                    if (respuesta.NumberRangeResponse.Length != 0 || soloGenericas)
                     {
                         respuesta.NumberRangeResponse =
                             GenerarResolucionNotasGenerica(respuesta.NumberRangeResponse);
@@ -261,7 +262,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                              '{EscaparSql(resolucionClaveTecnica)}',
                              '{EscaparSql(certificadoId)}',
                              '{EscaparSql(certificadoClave)}',
-                             '{DateTime.Now.ToString("yyyy-MM-dd") + DateTime.Now.ToString("HH:mm:ss")}',
+                             '{DateTime.Now.ToString("yyyy-MM-dd") + " " + DateTime.Now.ToString("HH:mm:ss")}',
                              '{EscaparSql(resolucionPINSoftware)}',
                              '{EscaparSql(resolucionIdSoftware)}',
                              '{EscaparSql(resolucionCodigoPPP)}',

@@ -82,9 +82,9 @@ namespace AlbeNia.LibreriaC.MSAWS
                         var archivoTemp = ModificarTags(archivoLeido);
 
                         // Mirrors the source tree under RutaDestino and redirects "\Procesados"
-                        // folders to "\Originales". For example, C:\In\A\Procesados becomes
+                        // (or "/Procesados") folders to "\Originales". For example, C:\In\A\Procesados becomes
                         // D:\Out\A\Originales when RutaOrigen is C:\In and RutaDestino is D:\Out.
-                        var rutaTemp = archivo.DirectoryName.Replace(RutaOrigen, RutaDestino).Replace(@"\Procesados", @"\Originales");
+                        var rutaTemp = archivo.DirectoryName.Replace(RutaOrigen, RutaDestino).Replace(@"\Procesados", @"\Originales").Replace("/Procesados", "/Originales");
                         if (!File.Exists(rutaTemp))
                             Directory.CreateDirectory(rutaTemp);
                         Utilidades.EscribirArchivos.EscribirArchivoNombreFijo(Path.Combine(rutaTemp, archivo.Name), archivoTemp);

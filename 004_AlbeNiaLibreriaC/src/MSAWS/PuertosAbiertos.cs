@@ -36,7 +36,7 @@ public class PuertosAbiertos
         string template = LeerArchivos.LeerArchivoAString(RutaPrincipal.RutaConfigOEmail + "CorreoNotificacionPuertosCerradosPlantilla.html", Encoding.UTF8);
         // The template must contain placeholders {0} and {1}, otherwise string.Format throws.
         string mensajeHtml = string.Format(template, "Empresa Identificador", msg);
-        Email.EnviarCorreos enviarCorreoEmpresa = new Email.EnviarCorreos(Destinatario, "envios@notificaciones.example", null, null, Asunto, mensajeHtml, null, "25", "smtp.dreamhost.com", "SMTP_PASSWORD_PLACEHOLDER", "Notificación NRA");
+        Email.EnviarCorreos enviarCorreoEmpresa = new Email.EnviarCorreos("envios@notificaciones.example", Destinatario, null, null, Asunto, mensajeHtml, null, "25", "smtp.dreamhost.com", "SMTP_PASSWORD_PLACEHOLDER", "Notificación NRA");
         enviarCorreoEmpresa.EnviarCorreoSMTP();
     }
 

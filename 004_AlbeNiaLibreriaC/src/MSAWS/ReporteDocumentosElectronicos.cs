@@ -60,7 +60,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                 {
                     // The check looks at the file name directly under the reported folder, while
                     // the copy below goes into two subfolder levels.
-                    if (!File.Exists(DocumentosCuyaInformacionSeReporto + uBLOrigen.Split('\\')[uBLOrigen.Split('\\').Length - 1])) //Se valida que el archivo no exista donde se Cuarda la Informacion reportada para asi no repetir la misma informacion.
+                    if (!File.Exists(DocumentosCuyaInformacionSeReporto + uBLOrigen.Split('\\', '/')[uBLOrigen.Split('\\', '/').Length - 1])) //Se valida que el archivo no exista donde se Cuarda la Informacion reportada para asi no repetir la misma informacion.
                     {
                         ArrayList DocumentoPSD = LeerArchivos.LeerArchivoAArrayList(uBLOrigen);
 
@@ -115,8 +115,8 @@ namespace AlbeNia.LibreriaC.MSAWS
                         }
 
                         //Mover el documento revisado a la carpeta de donde se obtuvo la informacion, por si se usa otro usuario y no puede manipular la carpeta compartida
-                        ProcesarArchivos.ValidarDirectorio(DocumentosCuyaInformacionSeReporto + uBLOrigen.Split('\\')[uBLOrigen.Split('\\').Length - 3] + @"\" + uBLOrigen.Split('\\')[uBLOrigen.Split('\\').Length - 2] + @"\");
-                        File.Copy(uBLOrigen, DocumentosCuyaInformacionSeReporto + uBLOrigen.Split('\\')[uBLOrigen.Split('\\').Length - 3] + @"\" + uBLOrigen.Split('\\')[uBLOrigen.Split('\\').Length - 2] + @"\" + uBLOrigen.Split('\\')[uBLOrigen.Split('\\').Length - 1]);
+                        ProcesarArchivos.ValidarDirectorio(DocumentosCuyaInformacionSeReporto + uBLOrigen.Split('\\', '/')[uBLOrigen.Split('\\', '/').Length - 3] + @"\" + uBLOrigen.Split('\\', '/')[uBLOrigen.Split('\\', '/').Length - 2] + @"\");
+                        File.Copy(uBLOrigen, DocumentosCuyaInformacionSeReporto + uBLOrigen.Split('\\', '/')[uBLOrigen.Split('\\', '/').Length - 3] + @"\" + uBLOrigen.Split('\\', '/')[uBLOrigen.Split('\\', '/').Length - 2] + @"\" + uBLOrigen.Split('\\', '/')[uBLOrigen.Split('\\', '/').Length - 1]);
                         File.Delete(uBLOrigen);
 
                         list.Clear();

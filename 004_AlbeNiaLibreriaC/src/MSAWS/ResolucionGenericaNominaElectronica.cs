@@ -66,6 +66,22 @@ namespace AlbeNia.LibreriaC.MSAWS
         }
 
         /// <summary>
+        /// Registers the generic ranges (NC, ND, NI, NIA) of each payroll company, without asking DIAN, in
+        /// Parametros_FEVP.db beside the configured SQLite file and in the configuration database.
+        /// </summary>
+        public void IniciarProcesamiento(string configuracionSQLiteProcesos)
+        {
+            string rutaConfiguracionSQlite = File.Exists(configuracionSQLiteProcesos) ? LeerArchivos.LeerArchivoAString(configuracionSQLiteProcesos).Trim() : string.Empty;
+            if (!string.IsNullOrWhiteSpace(rutaConfiguracionSQlite)) { rutaConfiguracionSQlite = Path.Combine(Path.GetDirectoryName(rutaConfiguracionSQlite), "Parametros_FEVP.db"); }
+            string cadenaConexionSQlite = (!string.IsNullOrWhiteSpace(rutaConfiguracionSQlite) && File.Exists(rutaConfiguracionSQlite)) ? string.Format(RutaPrincipal.CadenaConexionSQlite, rutaConfiguracionSQlite) : RutaPrincipal.ConexionParametrosFEVPSQlite;
+            ConsultarResolucionesDIAN consultaResoluciones = new ConsultarResolucionesDIAN();
+            foreach (string configuracionEmpresa in listaNitsAConsultar)
+            {
+                consultaResoluciones.ConsultarResoluciones(configuracionEmpresa.Split('|'), cadenaConexionSQlite, GuardarEventosProcesamiento.CadenaConexionConfigPrd, true);
+            }
+        }
+
+        /// <summary>
         /// Takes segments 1, 2, 3, 4, 6, 7, 18 and 17, in that order, keeps what follows the first
         /// '|' in each and ends every value with '|'. A missing segment adds only the '|', so the
         /// output always has eight fields.

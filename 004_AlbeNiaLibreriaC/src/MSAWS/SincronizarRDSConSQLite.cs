@@ -59,7 +59,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                 // download step reads index 0 as the SQLite file and index 1 as the source schema.
                 Configuraciones = Utilidades.LeerArchivos.LeerArchivoAArrayList(hRutasConfig);
 
-                var cadenaConexionPruebas = GuardarEventosProcesamiento.CadenaConexionConfigPrd;
+                cadenaConexionPruebas = GuardarEventosProcesamiento.CadenaConexionConfigPrd;
                 // The connection string is the second "|" field of the stored value.
                 // ElementAtOrDefault yields null instead of throwing when there is no "|".
                 var obase = new OperacionesBaseDatos(cadenaConexionPruebas.Split('|').ElementAtOrDefault(1));
@@ -117,9 +117,7 @@ namespace AlbeNia.LibreriaC.MSAWS
                 string consulta = $"SELECT * FROM {Configuraciones[1].ToString().Split('|')[1]}.Resoluciones;";
                 EjecutarSelectSql objS = new EjecutarSelectSql();
                 bool msj2 = false;
-                // Rows are read with the test connection string held by this class. The one
-                // fetched in the constructor is a local variable that is used only for the
-                // credentials query.
+                // Rows are read with the production string that the constructor set.
                 DataSet ds = objS.SeleccionarSelect(consulta, cadenaConexionPruebas);
 
                 foreach (DataRow row in ds.Tables["EjecucionSelect"].Rows)

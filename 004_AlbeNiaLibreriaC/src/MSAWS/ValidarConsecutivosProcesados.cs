@@ -9,8 +9,9 @@ using System.Linq;
 namespace AlbeNia.LibreriaC.MSAWS
 {
     /// <summary>
-    /// Loads queries and connection strings from a configuration file and reads companies and rows,
-    /// but stores no result.
+    /// Loads queries and connection strings from a configuration file, looks each document read
+    /// from the FE database up in the replica, and writes the ones the replica lacks to
+    /// FacturasErpsAExportar.txt in the log folder.
     /// </summary>
     public class ValidarConsecutivosProcesados
     {
@@ -27,13 +28,12 @@ namespace AlbeNia.LibreriaC.MSAWS
             {
                 List<string> FacturasErpsAExportar = new List<string>();
                 // The configuration must have at least five "name=value" lines in this fixed
-                // order. Only the text between the first and second '=' is kept, so a value that
-                // itself contains '=' is truncated.
-                string consultaSQL = parametros[0].Split('=')[1];
-                string consultaSQLData = parametros[1].Split('=')[1];
-                string consultaSQLBdReplica = parametros[2].Split('=')[1];
-                string cadenaConexionFE = parametros[3].Split('=')[1];
-                string cadenaConexionFEPrd = parametros[4].Split('=')[1];
+                // order. Everything after the first '=' is the value.
+                string consultaSQL = parametros[0].Split(new[] { '=' }, 2)[1];
+                string consultaSQLData = parametros[1].Split(new[] { '=' }, 2)[1];
+                string consultaSQLBdReplica = parametros[2].Split(new[] { '=' }, 2)[1];
+                string cadenaConexionFE = parametros[3].Split(new[] { '=' }, 2)[1];
+                string cadenaConexionFEPrd = parametros[4].Split(new[] { '=' }, 2)[1];
 
                 //Buscar empresas activas para el proceso FEVP
                 List<string> empresasSeleccionadas = ConsultarProcesos.CargarArchivoParametrosEjecucionProceso("FEVP");
@@ -49,7 +49,14 @@ namespace AlbeNia.LibreriaC.MSAWS
                 foreach (DataRow dataRowActual in dtSetAccion.Tables["EjecucionSelect"].Rows)
                 {
                     String setting = dataRowActual["empresaIdentificador"].ToString();
+                    // The replica query takes {0} company and {1} document number; a document it
+                    // does not return is one to export again.
+                    string documentoNumero = dataRowActual["documentoNumero"].ToString();
+                    DataSet dtSetReplica = EjecutarSelect.SeleccionarSelect(string.Format(consultaSQLBdReplica, setting.Replace("'", "''"), documentoNumero.Replace("'", "''")), cadenaConexionFEPrd);
+                    if (dtSetReplica.Tables["EjecucionSelect"]?.Rows.Count == 0)
+                        FacturasErpsAExportar.Add(setting + "|" + documentoNumero);
                 }
+                System.IO.File.WriteAllLines(System.IO.Path.Combine(RutaPrincipal.RutaLog, "FacturasErpsAExportar.txt"), FacturasErpsAExportar);
             }
             catch (Exception ex)
             {

@@ -26,12 +26,11 @@ namespace AlbeNia.LibreriaC.Utilidades
             fs.Read(buffer, 0, 5);
             fs.Close();
 
-            // The FE FF case is caught by the earlier branch, which returns Encoding.Unicode
-            // (little-endian). FF FE is also checked only after the UTF-32 and UTF-7 cases.
+            // FF FE is checked only after the UTF-32 and UTF-7 cases.
             if (buffer[0] == 0xef && buffer[1] == 0xBB && buffer[2] == 0xBF)
                 enc = Encoding.UTF8;
             else if (buffer[0] == 0xfe && buffer[1] == 0xff)
-                enc = Encoding.Unicode;
+                enc = Encoding.BigEndianUnicode;
             else if (buffer[0] == 0 && buffer[1] == 0 && buffer[2] == 0xfe && buffer[3] == 0xff)
                 enc = Encoding.UTF32;
             else if (buffer[0] == 0x2b && buffer[1] == 0x2f && buffer[2] == 0x76)

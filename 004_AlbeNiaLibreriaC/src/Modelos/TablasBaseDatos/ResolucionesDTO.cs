@@ -45,5 +45,13 @@ namespace AlbeNia.LibreriaC.Modelos.TablasBaseDatos
         /// Gets or sets the ResolucionHasta.
         /// </summary>
         public string ResolucionHasta { get; set; }
+
+        public string ResolucionClaveTecnica { get; set; }
+        public string ResolucionCertificado { get; set; }
+        public string ResolucionCertificadoClave { get; set; }
+        public string ResolucionPINSoftware { get; set; }
+        public string ResolucionIdSoftware { get; set; }
+        public string ResolucionCodigoPPP { get; set; }
+        public string ResolucionSetId { get; set; }
     }
 }

@@ -1,0 +1,25 @@
+CREATE DATABASE IF NOT EXISTS AlbeNia_Procesamiento;
+CREATE TABLE IF NOT EXISTS AlbeNia_Procesamiento.DetalleDocumentos (
+  consecutivoProcesamiento VARCHAR(100) NOT NULL,
+  tipoProcesamiento VARCHAR(100) NULL,
+  configuracion VARCHAR(255) NOT NULL,
+  fecha DATETIME NULL,
+  archivoZIP VARCHAR(500) NULL,
+  archivoAProcesar VARCHAR(500) NULL,
+  archivoProcesado VARCHAR(500) NULL,
+  numeroDocumento VARCHAR(100) NOT NULL,
+  ciclo VARCHAR(100) NULL,
+  fechaInicio DATETIME NULL,
+  fechaProcesamiento DATETIME NULL,
+  fechaFin DATETIME NULL,
+  equipo VARCHAR(100) NULL,
+  tamanoArchivo INT NULL,
+  mensajeError TEXT NULL,
+  rutaProcesado VARCHAR(500) NULL,
+  rutaLog VARCHAR(500) NULL,
+  rutaS3 VARCHAR(500) NULL,
+  email VARCHAR(500) NULL,
+  nombreCliente VARCHAR(255) NULL,
+  nit VARCHAR(50) NULL,
+  PRIMARY KEY (consecutivoProcesamiento, configuracion, numeroDocumento)
+);
